@@ -1,0 +1,54 @@
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DockableWindow1 As Infragistics.Win.UltraWinDock.DockableWindow
+    Friend WithEvents dvFood_Group As System.Data.DataView
+    Friend WithEvents ReSize1 As SelreLio.Windows.Forms.ReSize
+    Friend WithEvents dsParameter As dsParameter
+    Friend WithEvents dsNB1XML As dsNB1XML
+    Friend WithEvents dsFood As dsFood
+    Friend WithEvents TreeRecipeType As Infragistics.Win.UltraWinTree.UltraTree
+    Friend WithEvents gridRecipe As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents PanelGeneral As System.Windows.Forms.Panel
+    Friend WithEvents lblGeneralRecipeTxt As System.Windows.Forms.Label
+    Friend WithEvents PanelIngredients As System.Windows.Forms.Panel
+    Friend WithEvents UltraDockManager1 As Infragistics.Win.UltraWinDock.UltraDockManager
+    Friend WithEvents lblGeneralCommentTxt As System.Windows.Forms.Label
+    Friend WithEvents lblGeneralSourceTxt As System.Windows.Forms.Label
+    Friend WithEvents lblGeneralCookTimeTxt As System.Windows.Forms.Label
+    Friend WithEvents lblGeneralPrepTimeTxt As System.Windows.Forms.Label
+    Friend WithEvents dvParam_Mail As System.Data.DataView
+    Friend WithEvents lblGeneralRecipeTypVal As System.Windows.Forms.Label
+    Friend WithEvents lblGeneralRecipeTypTxt As System.Windows.Forms.Label
+    Friend WithEvents lblGeneralRecipeGrpVal As System.Windows.Forms.Label
+    Private WithEvents mDoc As Drawing.Printing.PrintDocument
+    Friend WithEvents lblGeneralRecipeGrpTxt As System.Windows.Forms.Label
+    Friend WithEvents WindowDockingArea1 As Infragistics.Win.UltraWinDock.WindowDockingArea
+    Private WithEvents UltraTree_DropHightLight_DrawFilter As UltraTree_DropHightLight_DrawFilter_Class
+    Friend WithEvents DockableWindow3 As Infragistics.Win.UltraWinDock.DockableWindow
+    Friend WithEvents PanelPreparation As System.Windows.Forms.Panel
+    Friend WithEvents PanelIngredientsScaling As System.Windows.Forms.Panel
+    Friend WithEvents lblIngredients1 As System.Windows.Forms.Label
+    Friend WithEvents PanelIngredientsDetail As System.Windows.Forms.Panel
+    Friend WithEvents lblIngredients2 As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents lblIngredients3 As System.Windows.Forms.Label
+    Friend WithEvents daParam_Mail As System.Data.OleDb.OleDbDataAdapter
+    Friend WithEvents dsRecipe As dsRecipe
+    Friend WithEvents dsRecipeTypeTree As dsRecipeTypeTree
+    Friend WithEvents ImageListRec As System.Windows.Forms.ImageList
+    Friend WithEvents OleDbConnection1 As System.Data.OleDb.OleDbConnection
+    Friend WithEvents UltraStatusBar1 As Infragistics.Win.UltraWinStatusBar.UltraStatusBar
+    Friend WithEvents PanelRecipeType As System.Windows.Forms.Panel
+    Friend WithEvents _PanelRecipeType_Toolbars_Dock_Area_Left As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _PanelRecipeType_Toolbars_Dock_Area_Right As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _PanelRecipeType_Toolbars_Dock_Area_Top As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _PanelRecipeType_Toolbars_Dock_Area_Bottom As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents PanelRecipe As System.Windows.Forms.Panel
+    Friend WithEvents _PanelRecipe_Toolbars_Dock_Area_Left As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _PanelRecipe_Toolbars_Dock_Area_Right As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _PanelRecipe_Toolbars_Dock_Area_Top As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _PanelRecipe_Toolbars_Dock_Area_Bottom As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents utmRecipeType As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
+    Friend WithEvents utmRecipe As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
+End Class
