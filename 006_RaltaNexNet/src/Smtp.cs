@@ -295,10 +295,9 @@ namespace RaltaNex.Net
 						sndinc = totread;
 					totread -= sndinc;
 					mybyte		= Encoding.Default.GetBytes(Message.Substring(sp, sndinc));
-					sndinc = socket.Send(mybyte, mybyte.Length, 0);
-					tmpsndlen += sndinc;
-					sp = Convert.ToInt32(tmpsndlen);
-				}while((long)tmpsndlen < (long)Size);
+					tmpsndlen += socket.Send(mybyte, mybyte.Length, 0);
+					sp += sndinc;
+				}while(sp < Size);
 			}
 			catch
 			{
@@ -1568,24 +1567,15 @@ namespace RaltaNex.Net
 		}
 		private string FinalBody(string sTemp)
 		{
-			string sAdd = "";
-			string sStart = "\r\n.\r\n";
-			string sEnd = "\r\n..\r\n";
-			int x;
-			int i = 0;
-			int n = sStart.Length;
+			string sStart = "\r\n.";
+			string sEnd = "\r\n..";
 
-			if(sTemp.Substring(0, 3) == ".\r\n")			
+			if(sTemp.StartsWith("."))			
 			{
 				sTemp = "." + sTemp;
 
 			}
-			while((x = sTemp.IndexOf(sStart)) > -1)
-			{
-				sAdd = sTemp.Substring(i, x);
-				sAdd += sEnd;
-				sTemp = sAdd + sTemp.Substring(x + n);
-			}
+			sTemp = sTemp.Replace(sStart, sEnd);
 			return(sTemp);
 		}
 		private static string StripLineBreaks(string value)
