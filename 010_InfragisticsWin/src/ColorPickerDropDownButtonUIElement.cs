@@ -30,7 +30,7 @@ namespace Infragistics.Win
 		/// <param name="adjustableArea">The adjustable area</param>
 		/// <param name="captureMouseForElement">The element to mouse capture for</param>
 		/// <returns>True to bypass default behavior</returns>
-		protected internal override bool OnMouseDown(MouseEventArgs e, bool adjustableArea, ref UIElement captureMouseForElement)
+		protected override bool OnMouseDown(MouseEventArgs e, bool adjustableArea, ref UIElement captureMouseForElement)
 		{
 			
 			// The parent is reached through the cast property, so this button only reports through

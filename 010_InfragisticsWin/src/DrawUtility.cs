@@ -727,12 +727,12 @@ namespace Infragistics.Win
 						brush = drawCache.GetSolidBrush( backColor );
 					else
 					{
-						// Transparent is kept exactly; any other colour is snapped to the nearest
-						// colour the surface can show.
+						// Colours are used as they are: Mono's GetNearestColor answers transparent
+						// black.
 						if ( backColor == Color.Transparent )
 							brush = new SolidBrush(Color.Transparent);
 						else
-							brush = new SolidBrush(graphics.GetNearestColor(backColor));
+							brush = new SolidBrush(backColor);
 					}
 
 					if ( brush != null )
@@ -757,15 +757,14 @@ namespace Infragistics.Win
 					HatchBrush hatchBrush			= null;
 					HatchStyle hatchStyle			= AppearanceData.ConvertToHatchStyle(appearanceData.BackHatchStyle);
 
-					// backColor draws the hatch lines and backColor2 the background between them;
-					// both are snapped to the nearest colour except Transparent.
+					// backColor draws the hatch lines and backColor2 the background between them.
 					Color foreColor					= backColor == Color.Transparent ? 
 														backColor :
-														graphics.GetNearestColor( backColor ); 
+														backColor; 
 
 					Color bgColor					= backColor2 == Color.Transparent ?
 														backColor2 :
-														graphics.GetNearestColor( backColor2 );
+														backColor2;
 
 
 					if ( drawCache != null )

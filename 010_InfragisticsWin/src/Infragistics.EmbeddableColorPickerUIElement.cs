@@ -166,7 +166,7 @@ namespace Infragistics.Win
 		/// <param name="adjustableArea">The adjustable area.</param>
 		/// <param name="captureMouseForElement">This parameter can be used to specify an UIElement instance to capture the mouse.</param>
 		/// <returns>Returns whether to continue the message loop or not.</returns>
-		protected internal override bool OnMouseDown( System.Windows.Forms.MouseEventArgs e, bool adjustableArea, ref UIElement captureMouseForElement )
+		protected override bool OnMouseDown( System.Windows.Forms.MouseEventArgs e, bool adjustableArea, ref UIElement captureMouseForElement )
 		{
 			// Every mouse down is reported to listeners. Returning true tells the caller to
 			// continue the message loop, as the summary says.

@@ -134,9 +134,8 @@ namespace Infragistics.Shared
 				ResourceStringManager loader = GetLoader();
 				if (loader == null)
 					return null;
-				// ResourceManager returns null when no resource has that name. If arguments were
-				// also given, String.Format then throws ArgumentNullException on that null.
-				strVal = loader.rm.GetString(stringName, formatProvider);
+				// A name that no resource holds yields the name itself.
+				strVal = ResourceLookup.GetString(loader.rm, stringName, formatProvider);
 			}
 
 			if (args != null && args.Length > 0)

@@ -189,19 +189,19 @@ namespace Infragistics.Win.UltraWinMaskedEdit
     #region CharMeasureCache
 
     /// <summary>
-    /// Holds one cached measurement per section, as a CachedIndex and a CachedWidth. A new cache
-    /// starts at -1 and 0, and CopyTo drops the target's cache so the next measurement starts
-    /// fresh.
+    /// Holds where a section's characters start in the measurement cache (StartIndex) and how
+    /// many there are (NumChars). A new cache starts at -1 and 0, and CopyTo drops the target's
+    /// cache so the next measurement starts fresh.
     /// </summary>
     internal class CharMeasureCache
     {
-        internal int CachedIndex = -1;
-        internal int CachedWidth = 0;
+        internal int StartIndex = -1;
+        internal int NumChars = 0;
 
         internal CharMeasureCache()
         {
-            this.CachedIndex = -1;
-            this.CachedWidth = 0;
+            this.StartIndex = -1;
+            this.NumChars = 0;
         }
     }
     #endregion CharMeasureCache

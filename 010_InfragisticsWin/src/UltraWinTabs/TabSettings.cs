@@ -250,7 +250,7 @@ namespace Infragistics.Win.UltraWinTabs
 				if ( null == this.appearanceTabArea )
 				{
 					this.appearanceTabArea = new AppearanceHolder();
-					this.appearanceTabArea.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+					this.appearanceTabArea.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 				}
                 
 				// Reassigned on every read so the holder always works against the current
@@ -274,7 +274,7 @@ namespace Infragistics.Win.UltraWinTabs
 						this.appearanceTabArea = new AppearanceHolder();
 						// Same creation and wiring as the getter, so whichever accessor runs first
 						// creates the holder.
-						this.appearanceTabArea.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+						this.appearanceTabArea.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 					}
                     
 					// The collection is updated before the appearance is stored, the same order
@@ -621,7 +621,7 @@ namespace Infragistics.Win.UltraWinTabs
 				if ( null == this.appearanceTabs )
 				{
 					this.appearanceTabs = new AppearanceHolder();
-					this.appearanceTabs.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+					this.appearanceTabs.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 				}
 				// Kept in step with the current Appearances collection on every read.
 				this.appearanceTabs.Collection = this.Appearances;
@@ -638,7 +638,7 @@ namespace Infragistics.Win.UltraWinTabs
 					if ( this.appearanceTabs == null )
 					{
 						this.appearanceTabs = new AppearanceHolder();
-						this.appearanceTabs.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+						this.appearanceTabs.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 					}
 					this.appearanceTabs.Collection = this.Appearances;
 					this.appearanceTabs.Appearance = value;
@@ -690,7 +690,7 @@ namespace Infragistics.Win.UltraWinTabs
 				if ( null == this.appearanceSelected )
 				{
 					this.appearanceSelected = new AppearanceHolder();
-					this.appearanceSelected.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+					this.appearanceSelected.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 				}
                 
 				// Reassigned on every read so a replaced Appearances collection is picked up.
@@ -709,7 +709,7 @@ namespace Infragistics.Win.UltraWinTabs
 					if ( this.appearanceSelected == null )
 					{
 						this.appearanceSelected = new AppearanceHolder();
-						this.appearanceSelected.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+						this.appearanceSelected.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 					}
                     
 					this.appearanceSelected.Collection = this.Appearances;
@@ -774,7 +774,7 @@ namespace Infragistics.Win.UltraWinTabs
 				if ( null == this.appearanceHotTrack )
 				{
 					this.appearanceHotTrack = new AppearanceHolder();
-					this.appearanceHotTrack.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+					this.appearanceHotTrack.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 				}
 				// Kept pointed at the current Appearances collection.
 				this.appearanceHotTrack.Collection = this.Appearances;
@@ -791,7 +791,7 @@ namespace Infragistics.Win.UltraWinTabs
 					if ( this.appearanceHotTrack == null )
 					{
 						this.appearanceHotTrack = new AppearanceHolder();
-						this.appearanceHotTrack.SubObjectPropChanged += new PropChangeEventHandler( base.SubObjectPropChangeHandler );
+						this.appearanceHotTrack.SubObjectPropChanged += new SubObjectPropChangeEventHandler( base.SubObjectPropChangeHandler );
 					}
 					this.appearanceHotTrack.Collection = this.Appearances;
 					this.appearanceHotTrack.Appearance = value;
