@@ -19,7 +19,7 @@ Module CyveBex_Function_Library
         subKey = "Software\Melnenix Software\Recipe CyveBex"
 
         userName = General_Function_Library.RegValueRead(Microsoft.Win32.RegistryHive.LocalMachine, subKey, "User Name", "")
-        licenseKey = General_Function_Library.RegValueRead(Microsoft.Win32.RegistryHive.LocalMachine, subKey, "license Key", "")
+        licenseKey = General_Function_Library.RegValueRead(Microsoft.Win32.RegistryHive.LocalMachine, subKey, "License Key", "")
 
 
         ' The remaining uses are read from the Revision value of the Version subkey beneath the

@@ -404,8 +404,8 @@ Public Class FormMail
             Exit Sub
         End If
 
-        smtptest.MessageTypeValue = RaltaNex.Net.SmtpMessageType.smtpPlain
-        smtptest.PriorityValue = RaltaNex.Net.SmtpPriority.smtpNormal
+        smtptest.MessageTypeValue = RaltaNex.Net.SmtpMessageType.PlainText
+        smtptest.PriorityValue = RaltaNex.Net.SmtpPriority.Normal
         ' The body is passed untrimmed so its leading blank lines survive, while the addresses and
         ' subject are trimmed.
         result = smtptest.SendMail(UTEToTxt.Text.Trim, UTEFromTxt.Text.Trim, UTESubjectTxt.Text.Trim, UTEMessageTxt.Text)

@@ -197,9 +197,7 @@ Public Class FormRegister
             RegO = Registry.LocalMachine.CreateSubKey(strSubKey)
             ' Set the key value to the value passed in
             RegO.SetValue("User Name", userName)
-            ' Registry value names are case-insensitive, so the lowercase "license" does not
-            ' create a separate value.
-            RegO.SetValue("license Key", licenseKey)
+            RegO.SetValue("License Key", licenseKey)
             ' close the key
             RegO.Close()
 
