@@ -840,5 +840,8 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			// Always true, which lets the base editor call DoDropDown and DoCloseUp.
 			get{return true;}
 		}
+
+		// OnOwnerKeyDown above needs the owner's key events.
+		protected override bool WantsOwnerKeyEvents { get { return true; } }
 	}
 }

@@ -35,7 +35,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
     [DefaultProperty("Buttons")]
     [Designer(typeof(UltraCalculatorDropDownDesigner), typeof(IDesigner))]
     [AccessibleDescription("UltraCalculatorDropDown")]    
-    public class UltraCalculatorDropDown : Infragistics.Win.UltraWinEditors.UltraControlBase, IProvidesEmbeddableEditor, IUltraLicensedComponent
+    public partial class UltraCalculatorDropDown : Infragistics.Win.UltraWinEditors.UltraControlBase, IProvidesEmbeddableEditor, IUltraLicensedComponent
     {
         #region Private Vars
 

@@ -14,8 +14,8 @@ namespace Infragistics.Win
 			bool ignoreClicksInExclusionArea, DropDownPosition dropDownPosition, bool eatMouseMessageOnAutoCloseup )
 		{
 			this.m_Owner = owner;
-			this.m_DropDownControl = dropDownControl;
-			this.m_EditControl = editControl;
+			this.m_EditControl = dropDownControl;
+			this.m_DropDownControl = editControl;
 			this.m_dToClose = closeUpHandler;
 			if ( closeUpHandler != null )
 				this.CloseUp += closeUpHandler;

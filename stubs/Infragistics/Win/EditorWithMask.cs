@@ -398,17 +398,17 @@ namespace Infragistics.Win
 			this.GetAppearanceData( ref appData, ref flags, owner, ownerContext );
 		}
 
-		// Selected characters: the system highlight colours.
+		// Selected characters: the selection colours.
 		public void ResolveLiteralCharAppearance( ref AppearanceData appData, ref AppearancePropFlags flags, EmbeddableEditorOwnerBase owner, object ownerContext )
 		{
 			if ( ( flags & AppearancePropFlags.BackColor ) != 0 )
 			{
-				appData.BackColor = SystemColors.Highlight;
+				appData.BackColor = this.SelectedTextBackColor;
 				flags &= ~AppearancePropFlags.BackColor;
 			}
 			if ( ( flags & AppearancePropFlags.ForeColor ) != 0 )
 			{
-				appData.ForeColor = SystemColors.HighlightText;
+				appData.ForeColor = this.SelectedTextForeColor;
 				flags &= ~AppearancePropFlags.ForeColor;
 			}
 			this.GetAppearanceData( ref appData, ref flags, owner, ownerContext );
@@ -462,7 +462,7 @@ namespace Infragistics.Win
 		public string GetText( MaskMode maskMode )
 		{
 			MaskedEditElementInfo info = this.EditInfo;
-			return info != null ? info.GetText( maskMode ) : string.Empty;
+			return info != null && info.GetText( maskMode ) != null ? info.GetText( maskMode ) : string.Empty;
 		}
 
 		// Repaints the element being edited, which draws the caret where the edit state puts it.
@@ -575,7 +575,6 @@ namespace Infragistics.Win
 				if ( info == null )
 					throw new InvalidOperationException( StringResources.GetString( "LE_InvalidOperationException_NotInEditMode" ) );
 				info.Value = value;
-				this.RaiseValueChangedEvent();
 			}
 		}
 
@@ -633,6 +632,7 @@ namespace Infragistics.Win
 			e.Handled = true;
 			string before = info.GetText( MaskMode.IncludeBoth );
 			info.SelectedText = e.KeyChar.ToString();
+			this.OnCharTyped( info, e.KeyChar );
 			if ( before != info.GetText( MaskMode.IncludeBoth ) )
 				this.RaiseValueChangedEvent();
 		}

@@ -118,6 +118,7 @@ namespace Infragistics.Win
 				return false;
 			this.elementBeingEdited = element;
 			this.isInEditMode = true;
+			this.UnhookOwnerKeys();
 			if ( this.WantsOwnerKeyEvents && element.Owner != null )
 			{
 				this.hookedOwner = element.Owner;
@@ -247,21 +248,14 @@ namespace Infragistics.Win
 
 		protected virtual void OnOwnerKeyPress( object sender, KeyPressEventArgs e )
 		{
-			this.RaiseKeyPress( e );
 		}
 
 		protected virtual void OnOwnerKeyDown( object sender, KeyEventArgs e )
 		{
-			KeyEventHandler handler = this.KeyDown;
-			if ( handler != null )
-				handler( this, e );
 		}
 
 		protected virtual void OnOwnerKeyUp( object sender, KeyEventArgs e )
 		{
-			KeyEventHandler handler = this.KeyUp;
-			if ( handler != null )
-				handler( this, e );
 		}
 
 		protected void RaiseKeyPress( KeyPressEventArgs e )
@@ -276,7 +270,7 @@ namespace Infragistics.Win
 		protected override void OnDispose()
 		{
 			if ( this.isInEditMode )
-				this.ExitEditMode( true, false );
+				this.DropEditMode();
 			base.OnDispose();
 		}
 	}
@@ -426,7 +420,7 @@ namespace Infragistics.Win
 
 		protected override void OnKeyDown( KeyEventArgs e )
 		{
-			if ( this.listener != null )
+			if ( !this.RaiseEditorKeyDown( e ) && this.listener != null )
 				this.listener.OnKeyDown( e );
 			base.OnKeyDown( e );
 		}
