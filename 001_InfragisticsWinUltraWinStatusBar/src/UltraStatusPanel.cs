@@ -32,7 +32,7 @@ namespace Infragistics.Win.UltraWinStatusBar
     /// The object that controls the appearance and behavior of a single panel in the status bar.
     /// </summary>
     [TypeConverter( typeof( UltraStatusPanel.UltraStatusPanelTypeConverter ) )]
-	public class UltraStatusPanel : KeyedSubObjectBase
+	public partial class UltraStatusPanel : KeyedSubObjectBase
 	{
 		#region Constants
 

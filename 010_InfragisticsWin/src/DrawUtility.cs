@@ -25,7 +25,7 @@ namespace Infragistics.Win
 	/// <summary>
 	/// Draw utility class.
 	/// </summary>
-	public class DrawUtility
+	public partial class DrawUtility
 	{
 		/// <summary>
 		/// Used by the elliptical gradient to scale both axes of the rectangle; an ellipse with

@@ -258,6 +258,7 @@ namespace Infragistics.Shared
 		public KeyedSubObjectsCollectionBase PrimaryCollection
 		{
 			get { return this.primaryCollection; }
+			set { this.primaryCollection = value; }
 		}
 
 		protected virtual void OnAddedToCollection( KeyedSubObjectsCollectionBase collection )

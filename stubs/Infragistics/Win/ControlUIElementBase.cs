@@ -304,7 +304,7 @@ namespace Infragistics.Win
 			}
 			UIElement down = this.mouseDownElement;
 			this.mouseDownElement = null;
-			if ( down != null && down == element && e.Button == MouseButtons.Left && !down.Disposed )
+			if ( down != null && down == element && e.Button == MouseButtons.Left && !down.Disposed && !( down is ButtonUIElementBase ) )
 				down.RouteClick();
 		}
 

@@ -307,7 +307,7 @@ namespace Infragistics.Win
 			bool wasDown = ( this.buttonState & UIElementButtonState.MouseDown ) != 0;
 			this.SetState( UIElementButtonState.MouseDown, false );
 			if ( wasDown && this.Rect.Contains( e.X, e.Y ) )
-				this.OnElementClick();
+				this.OnClick();
 			return wasDown;
 		}
 
@@ -404,7 +404,7 @@ namespace Infragistics.Win
 
 		public abstract bool IsOpen { get; }
 
-		public virtual bool CanExpand { get { return true; } }
+		protected internal virtual bool CanExpand { get { return true; } }
 
 		protected abstract void Toggle();
 

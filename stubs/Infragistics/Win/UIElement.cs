@@ -120,7 +120,7 @@ namespace Infragistics.Win
 
 		public int Count { get { return this.list.Count; } }
 
-		public UIElement this[int index] { get { return (UIElement)this.list[index]; } }
+		public UIElement this[int index] { get { return (UIElement)this.list[index]; } set { this.list[index] = value; } }
 
 		public int Add( UIElement element )
 		{
@@ -316,7 +316,7 @@ namespace Infragistics.Win
 
 		public object GetContext( Type type )
 		{
-			return this.GetContext( type, false );
+			return this.GetContext( type, true );
 		}
 
 		public virtual object GetContext( Type type, bool checkParentElementContexts )

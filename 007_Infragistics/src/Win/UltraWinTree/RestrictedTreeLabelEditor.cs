@@ -10,7 +10,7 @@ namespace Infragistics.Win.UltraWinTree
 	/// <summary>
 	/// Text box used to edit node labels. Its key events are passed on to the owning tree.
 	/// </summary>
-	internal class RestrictedTreeLabelEditor : TextBox
+	internal partial class RestrictedTreeLabelEditor : TextBox
 	{
 		/// <summary>
 		/// Set to the tree that created the editor. When it is set, the text box's own key handling

@@ -17,7 +17,7 @@ namespace Infragistics.Win.UltraWinTree
 	/// <summary>
 	/// ScrollbarControl class
 	/// </summary>
-	public class ScrollbarControl
+	public partial class ScrollbarControl
 	{
 		#region Member Variables
 

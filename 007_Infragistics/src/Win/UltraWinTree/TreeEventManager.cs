@@ -39,7 +39,7 @@ namespace Infragistics.Win.UltraWinTree
 		/// </summary>
 		/// <param name="tree"><see cref="UltraTree"/></param>
 		public TreeEventManager( UltraTree tree ) 
-			: base( 19 )
+			: base( 21 )
 		{
 			this.tree = tree;
 		}
