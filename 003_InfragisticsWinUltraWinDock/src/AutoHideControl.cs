@@ -592,11 +592,11 @@ namespace Infragistics.Win.UltraWinDock
 			bool	isVertical = this.IsVertical;
 			int splitterBarWidth = this.Manager.SplitterBarWidth;
 
-			// A negative FlyoutSize component means no size has been stored, so the pane's
+			// A FlyoutSize component of zero or less means no size has been stored, so the pane's
 			// DisplaySize is used for the thickness.
-			if (isVertical && size.Width < 0)
+			if (isVertical && size.Width <= 0)
 				size.Width = pane.DisplaySize.Width;
-			else if (!isVertical && size.Height < 0)
+			else if (!isVertical && size.Height <= 0)
 				size.Height = pane.DisplaySize.Height;
 			
 			// The length across the tab area always comes from the inner bounds, and the thickness

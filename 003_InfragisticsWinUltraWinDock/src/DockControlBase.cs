@@ -515,6 +515,10 @@ namespace Infragistics.Win.UltraWinDock
         {
             this.OnDoubleClick(EventArgs.Empty);
         }
+        void IMouseRouter.OnAppCommandMouseDown(MouseEventArgs e) { ((IMouseRouter)this).J(e); }
+        void IMouseRouter.OnAppCommandMouseMove(MouseEventArgs e) { ((IMouseRouter)this).K(e); }
+        void IMouseRouter.OnAppCommandMouseUp(MouseEventArgs e) { ((IMouseRouter)this).L(e); }
+        void IMouseRouter.OnAppCommandDoubleClick(MouseEventArgs e) { ((IMouseRouter)this).I(e); }
         /// <summary>
         /// Relayed keys go through OnKeyDown and OnKeyUp, so the Handled rule and drag forwarding
         /// apply to them too.

@@ -652,7 +652,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( null == this.Manager )
 				throw new NotSupportedException( ResourceStrings.GetString( "LE_V2_Exception_2" ) );
 
-			this.Manager.FlyoutPane( this, activate, slide );
+			this.Manager.ShowFlyout( this, activate, slide );
 		}
 		#endregion Flyout
 		

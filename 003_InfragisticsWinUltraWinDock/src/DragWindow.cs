@@ -11,7 +11,7 @@ namespace Infragistics.Win.UltraWinDock
 	/// <summary>
 	/// Borderless form used while a pane is being dragged.
 	/// </summary>
-	internal class DragWindow : Form
+	internal partial class DragWindow : Form
 	{
 		#region Constructor
 

@@ -1209,6 +1209,10 @@ namespace Infragistics.Win.UltraWinDock
 			this.OnDoubleClick( System.EventArgs.Empty );
 		}
 
+		void IMouseRouter.J(MouseEventArgs e) { ((IMouseRouter)this).OnAppCommandMouseDown(e); }
+		void IMouseRouter.K(MouseEventArgs e) { ((IMouseRouter)this).OnAppCommandMouseMove(e); }
+		void IMouseRouter.L(MouseEventArgs e) { ((IMouseRouter)this).OnAppCommandMouseUp(e); }
+		void IMouseRouter.I(MouseEventArgs e) { ((IMouseRouter)this).OnAppCommandDoubleClick(e); }
 		#endregion
 	}
 }

@@ -467,7 +467,7 @@ namespace Infragistics.Win.UltraWinDock
 					// attachment would deliver each change twice.
 					this.baseAppearance = new AppearanceHolder();
 					if (this.manager != null)
-						this.baseAppearance.SubObjectPropChanged += new PropChangeEventHandler(this.SubObjectPropChangeHandler);
+						this.baseAppearance.SubObjectPropChanged += new SubObjectPropChangeEventHandler(this.SubObjectPropChangeHandler);
 				}
 				// The collection is reassigned on every read. A holder created before attachment
 				// is therefore bound to the manager's Appearances the first time it is read
@@ -496,7 +496,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.baseAppearance = new AppearanceHolder();
 						if (this.manager != null)
-							this.baseAppearance.SubObjectPropChanged += new PropChangeEventHandler(this.SubObjectPropChangeHandler);
+							this.baseAppearance.SubObjectPropChanged += new SubObjectPropChangeEventHandler(this.SubObjectPropChangeHandler);
 					}
 					// The holder is bound to the manager's collection before the appearance is
 					// assigned to it.
@@ -579,7 +579,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceCaptionActive = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceCaptionActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceCaptionActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				// Reassigning on every read keeps a holder created before attachment tied to the
@@ -603,7 +603,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceCaptionActive = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceCaptionActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceCaptionActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceCaptionActive.Collection = this.manager.Appearances;	
@@ -681,7 +681,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearancePaneActive = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearancePaneActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearancePaneActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -702,7 +702,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearancePaneActive = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearancePaneActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearancePaneActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearancePaneActive.Collection = this.manager.Appearances;	
@@ -779,7 +779,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceTabActive = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceTabActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceTabActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -799,7 +799,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceTabActive = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceTabActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceTabActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceTabActive.Collection = this.manager.Appearances;	
@@ -877,7 +877,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceCaption = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceCaption.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceCaption.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -899,7 +899,7 @@ namespace Infragistics.Win.UltraWinDock
                         // Created on assignment when no earlier read has created it.
                         this.appearanceCaption = new AppearanceHolder();
 						if (this.manager != null)
-                            this.appearanceCaption.SubObjectPropChanged += new PropChangeEventHandler(this.SubObjectPropChangeHandler);
+                            this.appearanceCaption.SubObjectPropChanged += new SubObjectPropChangeEventHandler(this.SubObjectPropChangeHandler);
 					}
 					if (this.manager != null)
                         this.appearanceCaption.Collection = this.manager.Appearances;	
@@ -975,7 +975,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceCaptionHotTracking = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceCaptionHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceCaptionHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -995,7 +995,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceCaptionHotTracking = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceCaptionHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceCaptionHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceCaptionHotTracking.Collection = this.manager.Appearances;	
@@ -1071,7 +1071,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceTabHotTracking = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceTabHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceTabHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -1091,7 +1091,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceTabHotTracking = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceTabHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceTabHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceTabHotTracking.Collection = this.manager.Appearances;	
@@ -1168,7 +1168,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearancePane = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearancePane.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearancePane.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -1189,7 +1189,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearancePane = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearancePane.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearancePane.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearancePane.Collection = this.manager.Appearances;	
@@ -1266,7 +1266,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceTab = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceTab.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceTab.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -1286,7 +1286,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceTab = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceTab.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceTab.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceTab.Collection = this.manager.Appearances;	
@@ -1362,7 +1362,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceSlidingGroupActive = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceSlidingGroupActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceSlidingGroupActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -1382,7 +1382,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceSlidingGroupActive = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceSlidingGroupActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceSlidingGroupActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceSlidingGroupActive.Collection = this.manager.Appearances;	
@@ -1457,7 +1457,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceSlidingGroupHotTracking = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceSlidingGroupHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceSlidingGroupHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -1477,7 +1477,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceSlidingGroupHotTracking = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceSlidingGroupHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceSlidingGroupHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceSlidingGroupHotTracking.Collection = this.manager.Appearances;	
@@ -1553,7 +1553,7 @@ namespace Infragistics.Win.UltraWinDock
 					this.appearanceSlidingGroup = new AppearanceHolder();
 
 					if (this.manager != null)
-						this.appearanceSlidingGroup.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+						this.appearanceSlidingGroup.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 				}
 
 				if (this.manager != null)
@@ -1573,7 +1573,7 @@ namespace Infragistics.Win.UltraWinDock
 					{
 						this.appearanceSlidingGroup = new AppearanceHolder();
 						if (this.manager != null)
-							this.appearanceSlidingGroup.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+							this.appearanceSlidingGroup.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 					}
 					if (this.manager != null)
 						this.appearanceSlidingGroup.Collection = this.manager.Appearances;	
@@ -2438,47 +2438,47 @@ namespace Infragistics.Win.UltraWinDock
 			
 			// Holders
 			if (this.appearanceCaptionActive != null)
-				this.appearanceCaptionActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceCaptionActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			// Holders created before attachment were made while the manager was null and were
 			// never subscribed, so each existing one is subscribed exactly once here. Holders
 			// created afterwards subscribe themselves in their getters or setters.
 			if (this.appearancePaneActive != null)
-				this.appearancePaneActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearancePaneActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceTabActive != null)
-				this.appearanceTabActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceTabActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceCaption != null)
-				this.appearanceCaption.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceCaption.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceCaptionHotTracking != null)
-				this.appearanceCaptionHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceCaptionHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceTabHotTracking != null)
-				this.appearanceTabHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceTabHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearancePane != null)
-				this.appearancePane.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearancePane.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceTab != null)
-				this.appearanceTab.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceTab.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			// The sliding group holders get the same one-time subscription.
 			if (this.appearanceSlidingGroup != null)
-				this.appearanceSlidingGroup.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceSlidingGroup.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceSlidingGroupActive != null)
-				this.appearanceSlidingGroupActive.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceSlidingGroupActive.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			if (this.appearanceSlidingGroupHotTracking != null)
-				this.appearanceSlidingGroupHotTracking.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceSlidingGroupHotTracking.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 
 			// The base holder is subscribed last. All holders use the same handler, so the order
 			// has no effect. Collection binding is not done here and waits until each property is
 			// next read or assigned.
 			if (this.baseAppearance != null)
-				this.baseAppearance.SubObjectPropChanged += new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.baseAppearance.SubObjectPropChanged += new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
 		}
 
 		/// <summary>
@@ -2749,7 +2749,7 @@ namespace Infragistics.Win.UltraWinDock
 			{
 				// Removal uses a new delegate over the same handler. Delegate removal matches by
 				// target and method, so this detaches the subscription added at attachment.
-				this.appearanceCaptionActive.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceCaptionActive.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 // Content is reset before the reference is dropped.
                 this.appearanceCaptionActive.Reset();
 				// Nulling the field makes HasActiveCaptionAppearance false from here on.
@@ -2759,7 +2759,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearancePaneActive != null )
 			{
 				// Same unsubscribe, reset and release sequence for the active pane holder.
-				this.appearancePaneActive.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearancePaneActive.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearancePaneActive.Reset();
 				this.appearancePaneActive = null;
 			}
@@ -2767,7 +2767,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceTabActive != null )
 			{
 				// Active tab holder, released the same way.
-				this.appearanceTabActive.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceTabActive.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceTabActive.Reset();
 				this.appearanceTabActive = null;
 			}
@@ -2775,7 +2775,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceCaption != null )
 			{
 				// Plain caption holder, released the same way.
-				this.appearanceCaption.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceCaption.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceCaption.Reset();
 				this.appearanceCaption = null;
 			}
@@ -2783,7 +2783,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceCaptionHotTracking != null )
 			{
 				// Hot-tracking caption holder, released the same way.
-				this.appearanceCaptionHotTracking.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceCaptionHotTracking.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceCaptionHotTracking.Reset();
 				this.appearanceCaptionHotTracking = null;
 			}
@@ -2791,7 +2791,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceTabHotTracking != null )
 			{
 				// Hot-tracking tab holder, released the same way.
-				this.appearanceTabHotTracking.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceTabHotTracking.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceTabHotTracking.Reset();
 				this.appearanceTabHotTracking = null;
 			}
@@ -2799,7 +2799,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearancePane != null )
 			{
 				// Plain pane holder, released the same way.
-				this.appearancePane.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearancePane.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearancePane.Reset();
 				this.appearancePane = null;
 			}
@@ -2807,7 +2807,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceTab != null )
 			{
 				// Plain tab holder, released the same way.
-				this.appearanceTab.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceTab.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceTab.Reset();
 				this.appearanceTab = null;
 			}
@@ -2815,7 +2815,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceSlidingGroup != null )
 			{
 				// Plain sliding group holder, released the same way.
-				this.appearanceSlidingGroup.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceSlidingGroup.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceSlidingGroup.Reset();
 				this.appearanceSlidingGroup = null;
 			}
@@ -2823,7 +2823,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceSlidingGroupActive != null )
 			{
 				// Active sliding group holder, released the same way.
-				this.appearanceSlidingGroupActive.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceSlidingGroupActive.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceSlidingGroupActive.Reset();
 				this.appearanceSlidingGroupActive = null;
 			}
@@ -2831,7 +2831,7 @@ namespace Infragistics.Win.UltraWinDock
 			if ( this.appearanceSlidingGroupHotTracking != null )
 			{
 				// Hot-tracking sliding group holder, released the same way.
-				this.appearanceSlidingGroupHotTracking.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.appearanceSlidingGroupHotTracking.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.appearanceSlidingGroupHotTracking.Reset();
 				this.appearanceSlidingGroupHotTracking = null;
 			}
@@ -2840,7 +2840,7 @@ namespace Infragistics.Win.UltraWinDock
 			{
 				// The base appearance holder is released last. After this every Has property
 				// returns false.
-				this.baseAppearance.SubObjectPropChanged -= new PropChangeEventHandler( this.SubObjectPropChangeHandler );
+				this.baseAppearance.SubObjectPropChanged -= new SubObjectPropChangeEventHandler( this.SubObjectPropChangeHandler );
                 this.baseAppearance.Reset();
 				this.baseAppearance = null;
 			}

@@ -167,7 +167,7 @@ namespace Infragistics.Win.UltraWinDock
 						// decides which dimension to set from Dock.
 						Dock = DockAreaPane.DockedLocationToDockStyle(this.Pane.DockedLocation);
 						this.PaneSizeHasBeenChanged( dockAreaSize );
-						this.Pane.Size = this.Size;
+						this.Pane.Size = this.AdjustSizeForPaneSizeChange( this.Size );
 					}
 					else
 					{

@@ -8,6 +8,9 @@ using Infragistics.Win.UltraWinMaskedEdit;
 using Infragistics.Win.UltraWinProgressBar;
 using Xunit;
 
+// The controls share one display and the X input focus: run the tests one at a time.
+[assembly: CollectionBehavior( DisableTestParallelization = true )]
+
 namespace Infragistics.Tests
 {
 	// An owner that hands an editor an integer value under an input mask, as a masked field does.

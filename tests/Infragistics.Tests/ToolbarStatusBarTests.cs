@@ -13,6 +13,12 @@ namespace Infragistics.Tests
 {
 	// A form with a main menu bar (File: Open, Exit), a toolbar in a panel (New, Delete) and a status
 	// bar, built the way designer code builds them; clicks go in through the controls' mouse handlers.
+	[CollectionDefinition( "ToolbarStatusBar", DisableParallelization = true )]
+	public class ToolbarStatusBarCollection
+	{
+	}
+
+	[Collection( "ToolbarStatusBar" )]
 	public class ToolbarStatusBarTests : IDisposable
 	{
 		private readonly Form form = new Form { Size = new Size( 500, 300 ) };
@@ -111,11 +117,10 @@ namespace Infragistics.Tests
 		[Fact]
 		public void StatusPanelsShowTheirTextAndWhatTheirStyleFormats()
 		{
-			UltraStatusPanel text = this.statusBar.Panels.Add( "TextPanel" );
-			text.SizingMode = PanelSizingMode.Spring;
-			UltraStatusPanel progress = this.statusBar.Panels.Add( "Progress" );
-			progress.Style = PanelStyle.Progress;
+			UltraStatusPanel text = new UltraStatusPanel { Key = "TextPanel", SizingMode = PanelSizingMode.Spring };
+			UltraStatusPanel progress = new UltraStatusPanel { Style = PanelStyle.Progress };
 			progress.ProgressBarInfo.Label = "[Value] of [Maximum]";
+			this.statusBar.Panels.AddRange( new[] { text, progress } );
 			this.statusBar.Panels["TextPanel"].Text = "3 of 10 Recipes";
 			progress.ProgressBarInfo.Value = 40;
 			Application.DoEvents();

@@ -1320,7 +1320,7 @@ namespace Infragistics.Win.UltraWinDock.Design
 		/// </summary>
 		private void OnActivationChanged(object sender, DropDownManager.ActivationChangedEventArgs e)
 		{
-			if (e.Type != DropDownManager.ActivationChangeType.Window)
+			if (e.Type != DropDownManager.ActivationChangeType.Activate)
 				return;
 
 			if (this.parentHwnd == e.HwndDeactivated)

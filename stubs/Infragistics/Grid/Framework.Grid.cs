@@ -425,7 +425,7 @@ namespace Infragistics.Win
 
 			protected override bool IsInputKey( Keys keyData )
 			{
-				return this.IsMapped( keyData ) || base.IsInputKey( keyData );
+				return keyData == Keys.Enter || keyData == Keys.Escape || this.IsMapped( keyData ) || base.IsInputKey( keyData );
 			}
 
 			// The editor's KeyDown/KeyPress/KeyUp hand the keys typed here to the owner's control

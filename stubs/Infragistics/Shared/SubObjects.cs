@@ -506,7 +506,7 @@ namespace Infragistics.Shared
 		protected DisposableObjectEnumeratorBase( ICollection collection )
 		{
 			this.collection = collection;
-			this.inner = collection.GetEnumerator();
+			this.inner = new ArrayList( collection ).GetEnumerator();
 		}
 
 		public object Current { get { return this.inner.Current; } }
@@ -518,7 +518,7 @@ namespace Infragistics.Shared
 
 		public void Reset()
 		{
-			this.inner = this.collection.GetEnumerator();
+			this.inner = new ArrayList( this.collection ).GetEnumerator();
 		}
 	}
 

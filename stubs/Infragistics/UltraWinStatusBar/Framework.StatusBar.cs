@@ -117,6 +117,7 @@ namespace Infragistics.Win.UIElementDrawing
 			{
 				format.HotkeyPrefix = hotkeyPrefix;
 				format.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces;
+				format.SetTabStops( 0, new float[] { 48 } );
 				Font useFont = font != null ? font : baseFont;
 				Size size = measure != null ? measure( g, useFont, format, text )
 					: text == null || text.Length == 0 ? Size.Empty : Size.Ceiling( g.MeasureString( text, useFont, PointF.Empty, format ) );

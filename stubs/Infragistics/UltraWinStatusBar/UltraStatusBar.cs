@@ -48,14 +48,6 @@ namespace Infragistics.Win.UltraWinStatusBar
 			return index;
 		}
 
-		public UltraStatusPanel Add( string key )
-		{
-			UltraStatusPanel panel = new UltraStatusPanel();
-			panel.Key = key;
-			this.Add( panel );
-			return panel;
-		}
-
 		public void AddRange( UltraStatusPanel[] panels )
 		{
 			foreach ( UltraStatusPanel panel in panels )
@@ -461,7 +453,7 @@ namespace Infragistics.Win.UltraWinStatusBar
 				format.Alignment = align == HAlign.Center ? StringAlignment.Center : align == HAlign.Right ? StringAlignment.Far : StringAlignment.Near;
 				format.LineAlignment = StringAlignment.Center;
 				format.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces | ( wrap ? 0 : StringFormatFlags.NoWrap );
-				format.SetTabStops( 0, new float[] { 24 } );
+				format.SetTabStops( 0, new float[] { 48 } );
 				g.DrawString( text, font != null ? font : this.Control.Font, brush, rect, format );
 			}
 			if ( font != null )

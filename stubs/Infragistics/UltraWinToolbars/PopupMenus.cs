@@ -193,8 +193,6 @@ namespace Infragistics.Win.UltraWinToolbars
 
 		public ToolbarsManagerMetrics Metrics { get { return this.popupTool.ToolbarsManager.Metrics; } }
 
-		public PopupMenuItem ActiveItem { get { return this.activeItem; } }
-
 		// An image column is shown when some tool of the menu has an image.
 		public bool ShowImages
 		{

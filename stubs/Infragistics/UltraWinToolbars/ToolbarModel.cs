@@ -195,12 +195,6 @@ namespace Infragistics.Win.UltraWinToolbars
 				this.Add( tool );
 		}
 
-		public void Remove( ToolBase tool )
-		{
-			this.InternalRemove( tool );
-			tool.parentCollection = null;
-		}
-
 		internal ToolBase Find( string key )
 		{
 			int index = this.IndexOf( key );
@@ -241,7 +235,7 @@ namespace Infragistics.Win.UltraWinToolbars
 		}
 
 		// The tool of this key in the manager's Tools, or this tool while there is none.
-		public ToolBase RootTool
+		internal ToolBase RootTool
 		{
 			get
 			{

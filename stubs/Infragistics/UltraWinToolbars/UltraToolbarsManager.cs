@@ -61,8 +61,6 @@ namespace Infragistics.Win.UltraWinToolbars
 			this.manager = manager;
 		}
 
-		internal PopupMenuAgent ActiveMenuAgent { get { return this.activeMenuAgent; } }
-
 		public void SetActiveMenuAgent( PopupMenuAgent agent )
 		{
 			this.activeMenuAgent = agent;
@@ -105,9 +103,13 @@ namespace Infragistics.Win.UltraWinToolbars
 			}
 			if ( !down || !this.manager.IsInputFor( Control.FromChildHandle( m.HWnd ) ) )
 				return false;
+			// Escape closes the menu the pointer last moved in, or else the innermost one.
 			if ( key == Keys.Escape && this.manager.CurrentPopupControl != null )
 			{
-				this.manager.CloseInnermostPopup();
+				if ( this.activeMenuAgent != null && this.activeMenuAgent.IsOpen )
+					this.activeMenuAgent.Close();
+				else
+					this.manager.CloseInnermostPopup();
 				return true;
 			}
 			return this.manager.ProcessShortcut( key | this.modifiers | Control.ModifierKeys );
@@ -607,6 +609,8 @@ namespace Infragistics.Win.UltraWinToolbars
 			if ( disposing )
 			{
 				Application.RemoveMessageFilter( this.closeupManager );
+				if ( this.dockWithinContainer != null )
+					this.dockWithinContainer.HandleCreated -= this.OnContainerHandleCreated;
 				this.HidePopups( null, false, true );
 				foreach ( FloatingToolbarWindowBase window in new ArrayList( this.floatingWindows.Values ) )
 					window.Dispose();

@@ -85,7 +85,7 @@ namespace Infragistics.Win
 			this.InvertRect( rect );
 		}
 
-		protected virtual void InvertRect( Rectangle rect )
+		public void InvertRect( Rectangle rect )
 		{
 			if ( this.Control != null )
 				ReversibleFrameDrawer.DrawFrame( this.Control.RectangleToScreen( rect ) );
