@@ -386,7 +386,7 @@ Public Class BandHeadersUIElement
         element.InitializeHeader(headerToPass)
         DirectCast(element, UIElement).Rect = ultraRect
 
-        If (element IsNot Nothing) Then DirectCast(MyBase.ChildElements, ArrayList).Add(element)
+        If (element IsNot Nothing) Then MyBase.ChildElements.Add(element)
 
     End Sub
 

@@ -329,7 +329,10 @@ Public Class BandsCollection
 
 	<Browsable(False), _
 	 DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-	Public Overrides WriteOnly Property All() As Object()
+	Public Overrides Property All() As Object()
+		Get
+			Return MyBase.All
+		End Get
 		Set(ByVal Value As Object())
 			Throw New NotSupportedException
 		End Set
@@ -365,7 +368,7 @@ Public Class BandsCollection
 			result = New UltraGridBand(Me._layout, band, excludeColumn)
 		End If
 
-		AddHandler result.SubObjectPropChanged, AddressOf Me.SubObjectPropChangeHandler
+		AddHandler result.SubObjectPropChanged, Me.SubObjectPropChangeHandler
 
 		MyBase.InternalAdd( result )
 		Return result
@@ -389,7 +392,7 @@ Public Class BandsCollection
 			For i = 0 To result.Length - 1
 				result(i) = Me(i + 1)
 				result( i ).DetachChildren()
-				RemoveHandler result( i ).SubObjectPropChanged, AddressOf Me.SubObjectPropChangeHandler
+				RemoveHandler result( i ).SubObjectPropChanged, Me.SubObjectPropChangeHandler
 			Next i
 
 			MyBase.List.RemoveRange( 1, Me.Count - 1 )
@@ -413,7 +416,7 @@ Public Class BandsCollection
 		While en.MoveNext
 			band = en.Current
 			band.DetachChildren()
-			RemoveHandler band.SubObjectPropChanged, AddressOf Me.SubObjectPropChangeHandler
+			RemoveHandler band.SubObjectPropChanged, Me.SubObjectPropChangeHandler
 		End While
 
 		MyBase.InternalClear()
@@ -527,7 +530,7 @@ Public Class BandsCollection
 		For i As Integer = 0 To Me.Count - 1
 			Me( i ).InitOverride( Me._layout, loadingFromDesignTime )
 			If Not loadingFromDesignTime Then
-				AddHandler Me( i ).SubObjectPropChanged, AddressOf Me.SubObjectPropChangeHandler
+				AddHandler Me( i ).SubObjectPropChanged, Me.SubObjectPropChangeHandler
 			End If
 		Next i
 	End Sub

@@ -243,7 +243,7 @@ Namespace Design
     ''' filter the list of controls to only contain controls that work with the current column.
     ''' </summary>
     Public Class ColumnEditorControlReferenceConverter
-        Inherits ComponentModel.ComponentConverter
+        Inherits System.ComponentModel.ComponentConverter
         ''' <summary>
         ''' Passes the type on to ComponentConverter, which supplies the candidate components that
         ''' IsValueAllowed then filters.
@@ -256,7 +256,7 @@ Namespace Design
         ''' Called for each candidate component when the property grid builds the list of standard
         ''' values. A False result leaves that candidate out.
         ''' </summary>
-        Protected Overloads Overrides Function IsValueAllowed(ByVal context As ComponentModel.ITypeDescriptorContext, ByVal value As Object) As Boolean
+        Protected Overloads Overrides Function IsValueAllowed(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal value As Object) As Boolean
             ' When no column is being edited, nothing is allowed and every candidate, Nothing
             ' included, gets False.
             Dim column As UltraGridColumn = If(context IsNot Nothing, TryCast(context.Instance, UltraGridColumn), Nothing)
@@ -290,7 +290,7 @@ Namespace Design
         ''' <param name="context">A System.ComponentModel.ITypeDescriptorContext that provides a format context</param>
         ''' <returns>GetPropertiesSupported returns true if this object supports properties; otherwise, false; PropertiesSupported 
         ''' returns false by default</returns>
-        Public Overrides Function GetPropertiesSupported(ByVal context As ComponentModel.ITypeDescriptorContext) As Boolean
+        Public Overrides Function GetPropertiesSupported(ByVal context As System.ComponentModel.ITypeDescriptorContext) As Boolean
             ' Returning False keeps the property grid from offering to expand the referenced
             ' control's properties under this property.
             Return False

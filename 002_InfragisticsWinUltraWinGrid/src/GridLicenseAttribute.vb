@@ -25,7 +25,7 @@ Friend NotInheritable Class GridLicenseAttribute
 	''' The component name goes straight to the base attribute, which does the rest of the
 	''' license handling.
 	''' </summary>
-	Friend Sub New(ByVal componentName As String)
+	Public Sub New(ByVal componentName As String)
 		MyBase.New(componentName)
 	End Sub
 

@@ -1688,7 +1688,7 @@ Public NotInheritable Class RowScrollRegion
 
                         ' The cached origin follows the pixel shift. The full-repaint branches
                         ' reset it to the base class offset instead.
-                        Me.cachedScrollOrigin -= state.ScrollDelta
+                        Me._cachedScrollOrigin -= state.ScrollDelta
 
                         Dim updateRect As Rectangle = Rectangle.Empty
 
@@ -1707,12 +1707,12 @@ Public NotInheritable Class RowScrollRegion
                         ' repainted.
                         state.InvalidRect = regionRect
                         state.InvalidateAll = True
-                        Me.cachedScrollOrigin = ScrollRegionBase.CachedOriginOffset
+                        Me._cachedScrollOrigin = ScrollRegionBase.CachedOriginOffset
                     End If
                 Else
                     state.InvalidRect = regionRect
                     state.InvalidateAll = True
-                    Me.cachedScrollOrigin = ScrollRegionBase.CachedOriginOffset
+                    Me._cachedScrollOrigin = ScrollRegionBase.CachedOriginOffset
                 End If
             End If
 

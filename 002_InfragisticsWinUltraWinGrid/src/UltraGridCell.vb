@@ -1136,7 +1136,7 @@ Public NotInheritable Class UltraGridCell
     ''' </example>
     ''' </remarks>
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Public ReadOnly Property Value() As Object
+    Public Property Value() As Object
         Get
             ' In the designer no data is read; the row supplies a value suited to the column's
             ' data type.
@@ -1179,6 +1179,9 @@ Public NotInheritable Class UltraGridCell
             Return Me.Row.GetCellValue(Me._column)
 
         End Get
+        Set(ByVal value As Object)
+            Me.Row.SetCellValue(Me, value)
+        End Set
     End Property
 #End Region ' Value
 
