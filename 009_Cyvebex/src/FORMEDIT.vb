@@ -678,7 +678,7 @@ Public Class FormEdit
       gridIngredient.DisplayLayout.Bands.Item(0).Columns("Descript").DataType = GetType(String)
 
       'Format the button fields
-      gridIngredient.DisplayLayout.Bands.Item(0).Columns("Change").Style = ColumnStyle.Button
+      gridIngredient.DisplayLayout.Bands.Item(0).Columns("Change").Style = Win.UltraWinGrid.ColumnStyle.Button
       gridIngredient.DisplayLayout.Bands.Item(0).Columns("Change").ButtonDisplayStyle = ButtonDisplayStyle.Always
       gridIngredient.DisplayLayout.Bands.Item(0).Columns("Change").CellAppearance.BackColor = System.Drawing.Color.LemonChiffon
       gridIngredient.DisplayLayout.Bands.Item(0).Columns("Food").CellAppearance.BackColor = System.Drawing.Color.LemonChiffon

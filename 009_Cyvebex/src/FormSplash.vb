@@ -29,7 +29,7 @@ Public Class FormSplash
 
     <STAThread()> Public Shared Sub Main()
         Dim lhThreadHandler As CustomExceptionHandler
-        Thread.CurrentThread.ApartmentState = ApartmentState.STA
+        If Thread.CurrentThread.ApartmentState <> ApartmentState.STA Then Thread.CurrentThread.ApartmentState = ApartmentState.STA
 
         lhThreadHandler = New CustomExceptionHandler
         ' Exceptions raised in UI event handlers are routed to lhThreadHandler. It has to be wired
@@ -76,6 +76,8 @@ Public Class FormSplash
         End If
 
         lblSplashVersion.Text = lblSplashVersion.Text & Me.version
+        ' Mono maps a form shown from its own Load handler only once Load returns, unless it is hidden first.
+        Me.Hide()
         Me.Show()
         Me.Activate()
         ' Load is still running on the UI thread, so DoEvents lets the splash paint before the
@@ -141,7 +143,7 @@ Public Class FormSplash
         If strCheckPath = "" Then
             ' With no recorded path, the current directory is accepted only when both files are in
             ' it, and it is then recorded as Path.
-            If File.Exists("CYVEBEX.MDB") And File.Exists("CYVEBEX.EXE") Then
+            If File.Exists("CyveBex.mdb") And File.Exists("Cyvebex.exe") Then
                 nRegistryKey.SetValue("Path", CurDir)
             Else
                 MessageBox.Show("Fatal Error: Recipe CyveBex files not found." & Chr(13) & Chr(10) & "Please uninstall the software and then reinstall it.", "Recipe CyveBex", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -155,7 +157,7 @@ Public Class FormSplash
                 ' Makes the recorded folder current so that the relative file checks below look
                 ' there.
                 ChDir(strCheckPath)
-                If File.Exists("CYVEBEX.MDB") And File.Exists("CYVEBEX.EXE") Then
+                If File.Exists("CyveBex.mdb") And File.Exists("Cyvebex.exe") Then
                 Else
                     MessageBox.Show("Fatal Error: Recipe CyveBex files not found." & Chr(13) & Chr(10) & "Please uninstall the software and then reinstall it.", "Recipe CyveBex", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End
