@@ -163,11 +163,13 @@ Partial Public Class FormMain
                         dsNB1XML.Tables("Recipe").Rows(CounterX).Item("Recipe_Cod") = NewRecipe_Cod
 
                         ' ReSet New Recipe_Type's Code Value
-                        For Temp2 = 0 To Recipe_TypeRowCount - 1
+                        For Temp2 = 0 To dsNB1XML.Tables("Recipe_Type_Res").Rows.Count - 1
                             If dsNB1XML.Tables("Recipe_Type_Res").Rows(Temp2).Item("Recipe_Cod") = Recipe_Cod Then
                                 dsNB1XML.Tables("Recipe_Type_Res").Rows(Temp2).Item("Recipe_Cod") = NewRecipe_Cod
                             End If
                         Next
+                        ' A link written straight into dsRecipeTypeTree follows the new code too.
+                        If XMLImport = "Imported Recipe Group" And Recipe_TypeRowCount = 0 Then NewRowData.Item("Recipe_Cod") = NewRecipe_Cod
 
                         ' ReSet New Recipe_Ingredient's Code Value
                         For Temp2 = 0 To IngredientCount - 1
@@ -211,6 +213,10 @@ Partial Public Class FormMain
                             tempRowData = dsRecipeTypeTree.Recipe_Group.NewRow
                             tempRowData.Item("Recipe_Grp") = Temp3
                             dsRecipeTypeTree.Recipe_Group.Rows.Add(tempRowData)
+                            tempRowData = dsRecipeTypeTree.Recipe_Type.NewRow
+                            tempRowData.Item("Recipe_Grp") = Temp3
+                            tempRowData.Item("Recipe_Typ") = "(None)"
+                            dsRecipeTypeTree.Recipe_Type.Rows.Add(tempRowData)
                         End If
 
                         FoundRowDataView = dvRecipe_Type.FindRows(New Object() {Temp3, Temp4})

@@ -84,8 +84,8 @@ Partial Public Class FormMain
                         ' against both the Meal-Master description and the program's own unit
                         ' name.
                         For Temp4 = 0 To dsParameter.Param_MMUnit.Count - 1
-                            If InStr(sUnit(0), dsParameter.Param_MMUnit(Temp4).MMDescr, CompareMethod.Text) <> 0 Or _
-                                InStr(sUnit(0), dsParameter.Param_MMUnit(Temp4).NBUnit, CompareMethod.Text) <> 0 Then
+                            If (dsParameter.Param_MMUnit(Temp4).MMDescr <> "" And InStr(sUnit(0), dsParameter.Param_MMUnit(Temp4).MMDescr, CompareMethod.Text) <> 0) Or _
+                                (dsParameter.Param_MMUnit(Temp4).NBUnit <> "" And InStr(sUnit(0), dsParameter.Param_MMUnit(Temp4).NBUnit, CompareMethod.Text) <> 0) Then
                                 myUnit = dsParameter.Param_MMUnit(Temp4).MMUnit
                                 Temp2 += myUnit.PadRight(3)
                                 Exit For
@@ -96,8 +96,8 @@ Partial Public Class FormMain
                         ' tried together.
                         If Temp4 = dsParameter.Param_MMUnit.Count And sUnit.GetUpperBound(0) > 0 Then
                             For Temp4 = 0 To dsParameter.Param_MMUnit.Count - 1
-                                If InStr(sUnit(0) & " " & sUnit(1), dsParameter.Param_MMUnit(Temp4).MMDescr, CompareMethod.Text) <> 0 Or _
-                                    InStr(sUnit(0) & " " & sUnit(1), dsParameter.Param_MMUnit(Temp4).NBUnit, CompareMethod.Text) <> 0 Then
+                                If (dsParameter.Param_MMUnit(Temp4).MMDescr <> "" And InStr(sUnit(0) & " " & sUnit(1), dsParameter.Param_MMUnit(Temp4).MMDescr, CompareMethod.Text) <> 0) Or _
+                                    (dsParameter.Param_MMUnit(Temp4).NBUnit <> "" And InStr(sUnit(0) & " " & sUnit(1), dsParameter.Param_MMUnit(Temp4).NBUnit, CompareMethod.Text) <> 0) Then
                                     myUnit = dsParameter.Param_MMUnit(Temp4).MMUnit
                                     Temp2 += myUnit.PadRight(3)
                                     Exit For

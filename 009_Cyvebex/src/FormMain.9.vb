@@ -90,7 +90,7 @@ Partial Public Class FormMain
                                 Temp3 = InStr("1234567890", Temp2)
                                 If Temp3 <> 0 Then Temp4 += Temp2
                             Next
-                            If CInt(Temp4) <> 0 And CInt(Temp4) <= 999 Then
+                            If Val(Temp4) <> 0 And Val(Temp4) <= 999 Then
                                 stage = "FoundServings"
                                 servings = Temp4
                                 ' Resetting count and direction here starts a fresh ingredient
@@ -170,7 +170,7 @@ Partial Public Class FormMain
                             If Mid(line, 12, 1) = "-" And count > 0 Then
                                 'If the fist char of a line has a - with no quantity or unit do not make it a separate line,
                                 'but add to the previous line (This makes the software more compatible with the software it came from.)
-                                ingr(3, count - 1) += Trim(Mid(line, 13))
+                                ingr(3, count - 1) += " " & Trim(Mid(line, 13))
                             Else
                                 'If the Quantity was not determined then the Ingredients Quantity was defined elsewhere.
                                 ingredient = Mid(line, 12)
