@@ -392,11 +392,11 @@ Public Class FormEdit
          Temp1 = .dvRecipe.Find(mRecipe_Cod)
          If Temp1 <> -1 Then
             UTEGeneralRecipeTxt.Text = .dvRecipe.Item(Temp1).Item("Recipe")
-            UTEGeneralCommentTxt.Text = .dvRecipe.Item(Temp1).Item("Comment")
-            UTEGeneralPrepTimeTxt.Text = .dvRecipe.Item(Temp1).Item("Prep_Time")
-            UTEGeneralCookTimeTxt.Text = .dvRecipe.Item(Temp1).Item("Cook_Time")
-            UTEGeneralSourceTxt.Text = .dvRecipe.Item(Temp1).Item("Source")
-            UTEPreparationTxt.Text = .dvRecipe.Item(Temp1).Item("Preparat")
+            UTEGeneralCommentTxt.Text = .dvRecipe.Item(Temp1).Item("Comment").ToString
+            UTEGeneralPrepTimeTxt.Text = .dvRecipe.Item(Temp1).Item("Prep_Time").ToString
+            UTEGeneralCookTimeTxt.Text = .dvRecipe.Item(Temp1).Item("Cook_Time").ToString
+            UTEGeneralSourceTxt.Text = .dvRecipe.Item(Temp1).Item("Source").ToString
+            UTEPreparationTxt.Text = .dvRecipe.Item(Temp1).Item("Preparat").ToString
             UMEIngredientsServings.Value = .dvRecipe.Item(Temp1).Item("Servings")
         'Place the current Recipe Name in the form caption
         Me.Text = .EditMode & " Recipe: " & UTEGeneralRecipeTxt.Text

@@ -132,6 +132,12 @@ Public Class RowsCollection
                 Return
             Case ListChangedType.Reset
                 Me._needsSort = True
+                ' A reset list (AcceptChanges) gives the grid new rows: none stays selected or active.
+                Dim grid As UltraGrid = TryCast(Me._band.Layout.Grid, UltraGrid)
+                If grid IsNot Nothing AndAlso Me._parentRow Is Nothing Then
+                    grid.TryClearRowSelection()
+                    If grid.ActiveRow IsNot Nothing AndAlso grid.ActiveRow.Band Is Me._band Then grid.SetActiveRow(Nothing, False)
+                End If
         End Select
         Me._dirty = True
     End Sub

@@ -234,7 +234,8 @@ Public Class UltraGridRow
         End If
         If Me._cells IsNot Nothing Then
             For Each cell As UltraGridCell In Me._cells.All
-                cell.ClearOriginalValue()
+                ' A cell still in edit mode keeps the value it had before the edit.
+                If Not cell.IsInEditMode Then cell.ClearOriginalValue()
                 cell.RejectUnboundData()
                 cell.SetDataChanged(False)
             Next
@@ -268,8 +269,14 @@ Public Class UltraGridRow
         Me._dataChanged = True
     End Sub
 
+    ' The cell entering edit mode takes its original value now.
     Friend Sub OnCellEnterEditMode()
         Me.BeginEditCore()
+        Dim cell As UltraGridCell = Me.Layout.CellInEditMode
+        If cell IsNot Nothing AndAlso cell.Row Is Me Then
+            cell.ClearOriginalValue()
+            Dim original As Object = cell.OriginalValue ' read now, so it is cached
+        End If
     End Sub
 
     Friend ReadOnly Property IsAddRow() As Boolean

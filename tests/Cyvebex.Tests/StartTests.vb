@@ -73,6 +73,33 @@ Friend NotInheritable Class ProgramFolder
         Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
     End Function
 
+    ''' <summary>
+    ''' Runs action, which opens a modal dialog that isDialog picks out; work then runs on the shown
+    ''' dialog, which is closed afterwards unless work closed it.
+    ''' </summary>
+    Friend Shared Sub OnDialog(ByVal action As Action, ByVal isDialog As Func(Of Form, Boolean), ByVal work As Action(Of Form))
+        Dim shown As Boolean = False
+        Dim failure As Exception = Nothing
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub(s, e)
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso isDialog(f))
+                    If dialog Is Nothing OrElse shown Then Return
+                    shown = True
+                    Try
+                        work(dialog)
+                    Catch ex As Exception
+                        failure = ex
+                    End Try
+                    If dialog.Visible Then dialog.Close()
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        If failure IsNot Nothing Then Throw New InvalidOperationException("In the dialog: " & failure.Message, failure)
+        Assert.True(shown, "No dialog was shown.")
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         CloseMain()
         RemoveHandler Application.Idle, AddressOf AnswerMessageBoxes

@@ -824,9 +824,18 @@ namespace Infragistics.Win.UltraWinDock
 			return this.IsPaneActive( pane );
 		}
 
-		// Repaints the captions and tabs, whose look follows the active pane.
+		// Repaints the captions and tabs, whose look follows the active pane; a tab group shows
+		// the pane that the focus went into.
 		internal void SynchControlMenus()
 		{
+			this.FindPane( delegate( DockablePaneBase pane )
+			{
+				DockableControlPane controlPane = pane as DockableControlPane;
+				if ( controlPane != null && controlPane.Parent != null && controlPane.Parent.ChildPaneStyle == ChildPaneStyle.TabGroup
+					&& controlPane.Parent.SelectedTabPane != controlPane && this.IsPaneActive( controlPane ) )
+					controlPane.Parent.SelectedTabPane = controlPane;
+				return false;
+			} );
 			foreach ( DockControlBase control in this.DockControls )
 				control.Invalidate();
 		}
