@@ -81,7 +81,10 @@ Partial Public Class FormMain
             printTarget = "Print Preview"
             ' The preview pulls pages from mDoc, so BeginPrint fires and reloads the print data
             ' first.
+            Dim printController As Printing.PrintController = mDoc.PrintController
             ppDlg.ShowDialog()
+            ' Mono's preview leaves its own controller on mDoc; printing later would only preview.
+            mDoc.PrintController = printController
         Catch
             ' The message is built from the legacy Err object, which the untyped Catch leaves
             ' filled.
@@ -175,11 +178,17 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' Runs at the start of every job on mDoc, including each preview and each pass of the print
-    ''' loop, so every run starts from freshly loaded data.
+    ''' loop. A pass of the page-range loop goes on from the page where the last one stopped; a job
+    ''' after a finished one (Print inside the preview) starts again from freshly loaded data.
     ''' </summary>
     Private Sub mDoc_BeginPrint(ByVal sender As Object, _
         ByVal e As System.Drawing.Printing.PrintEventArgs) _
         Handles mDoc.BeginPrint
+        If totalPages <> 0 Then
+            currentPage = 0
+            totalPages = 0
+            currentRow = 0
+        End If
         PrintArrayLoad()
     End Sub
 

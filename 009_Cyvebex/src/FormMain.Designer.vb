@@ -1131,6 +1131,7 @@ Partial Class FormMain
         'TreeRecipeType
         '
         Appearance1.BackColor = System.Drawing.Color.LemonChiffon
+        Me.TreeRecipeType.AllowDrop = True
         Me.TreeRecipeType.Appearance = Appearance1
         Me.TreeRecipeType.BorderStyle = Infragistics.Win.UIElementBorderStyle.Solid
         Me.TreeRecipeType.Dock = System.Windows.Forms.DockStyle.Fill

@@ -274,7 +274,7 @@ Partial Public Class FormMain
                     ' Every group created in the tree also gets a "(None)" type row. That row is
                     ' skipped here, so an empty group shows no child.
                     If StrComp(typ, "(None)") <> 0 Then
-                        TreeRecipeType.Nodes.Item(0).Nodes.Item(Temp3).Nodes.Add(grp & typ, typ)
+                        TreeRecipeType.Nodes.Item(0).Nodes.Item(grp).Nodes.Add(grp & typ, typ)
                     End If
                 End If
             Next Temp4
@@ -291,8 +291,8 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' dvRecipe_Group.Find searches the view's sort key. Its index is used directly as the group's
-    ''' child index, which holds while the view order and the tree order agree. When no "Cuisine"
+    ''' dvRecipe_Group.Find searches the view's sort key; the group's node is found by its key, the
+    ''' stored name, as the tree may sort the groups otherwise than the view. When no "Cuisine"
     ''' group exists, Find returns -1 and nothing expands.
     ''' </summary>
     Private Sub TreeRecipeTypeInit()
@@ -300,7 +300,7 @@ Partial Public Class FormMain
         Dim enumerator As Infragistics.Win.UltraWinTree.TreeKeyActionMappings.TreeKeyActionMappingEnumerator
         Temp1 = dvRecipe_Group.Find("Cuisine")
         If Temp1 <> -1 Then
-            TreeRecipeType.Nodes(0).Nodes(Temp1).Expanded = True
+            TreeRecipeType.Nodes(0).Nodes(CStr(dvRecipe_Group(Temp1)("Recipe_Grp"))).Expanded = True
         End If
         ' Finds the first Left-arrow mapping with no modifier keys and forbids it while the tree
         ' is in the Selectable state, so that key binding no longer acts there. The loop stops at

@@ -333,14 +333,11 @@ Public Class UltraGridBand
         If Me._layout Is Nothing Then Return
         Dim rows As RowsCollection = Me._layout.GetRows(True)
         If rows IsNot Nothing AndAlso rows.Band Is Me Then rows.Sort()
-        ' The regions start again from the first row, keeping the active row in view.
+        ' The regions start again from the first row.
         For Each rsr As RowScrollRegion In Me._layout.RowScrollRegions
             rsr.SetDirtyState(True, True)
         Next
         Me._layout.DirtyScrollRegions(True)
-        If Me._layout.Grid IsNot Nothing AndAlso Me._layout.Grid.ActiveRow IsNot Nothing AndAlso Me._layout.ActiveRowScrollRegion IsNot Nothing Then
-            Me._layout.ActiveRowScrollRegion.ScrollRowIntoView(Me._layout.Grid.ActiveRow)
-        End If
         Dim grid As UltraGrid = TryCast(Me._layout.Grid, UltraGrid)
         If grid IsNot Nothing Then grid.RaiseGridEvent(GridEventIds.AfterSortChange, New BandEventArgs(Me))
     End Sub

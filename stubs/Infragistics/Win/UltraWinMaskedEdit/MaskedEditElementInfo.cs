@@ -82,8 +82,13 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 
 		internal void InvalidateText()
 		{
-			if ( this.MaskEditEmbeddableElement != null && !this.MaskEditEmbeddableElement.Disposed )
-				this.MaskEditEmbeddableElement.DirtyChildElements();
+			if ( this.MaskEditEmbeddableElement == null || this.MaskEditEmbeddableElement.Disposed )
+				return;
+			this.MaskEditEmbeddableElement.DirtyChildElements();
+			// Not shown (the control is unfocused): the parent shows the text, so it is laid out anew.
+			UIElement parent = this.MaskEditEmbeddableElement.Parent;
+			if ( parent != null && !parent.ChildElements.Contains( this.MaskEditEmbeddableElement ) )
+				parent.DirtyChildElements();
 		}
 
 		// Whether the caret stands right after the section's last character.
