@@ -729,10 +729,7 @@ namespace Infragistics.Win
 					{
 						// Colours are used as they are: Mono's GetNearestColor answers transparent
 						// black.
-						if ( backColor == Color.Transparent )
-							brush = new SolidBrush(Color.Transparent);
-						else
-							brush = new SolidBrush(backColor);
+						brush = new SolidBrush(backColor);
 					}
 
 					if ( brush != null )
@@ -758,13 +755,9 @@ namespace Infragistics.Win
 					HatchStyle hatchStyle			= AppearanceData.ConvertToHatchStyle(appearanceData.BackHatchStyle);
 
 					// backColor draws the hatch lines and backColor2 the background between them.
-					Color foreColor					= backColor == Color.Transparent ? 
-														backColor :
-														backColor; 
+					Color foreColor					= backColor;
 
-					Color bgColor					= backColor2 == Color.Transparent ?
-														backColor2 :
-														backColor2;
+					Color bgColor					= backColor2;
 
 
 					if ( drawCache != null )

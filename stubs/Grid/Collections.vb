@@ -191,7 +191,7 @@ Public Class RowsCollection
             order = listOrder
         Else
             For Each row As UltraGridRow In Me.List
-                If row.ListIndex >= 0 AndAlso Not existing.ContainsValue(row) AndAlso listOrder.Contains(row) Then order.Add(row)
+                If listOrder.Contains(row) Then order.Add(row)
             Next
             order.AddRange(added)
         End If

@@ -235,7 +235,6 @@ Public Class RowSelectorUIElement
     End Sub
 End Class
 
-' A column, group or band header: its caption, and the sort indicator of a sorted column.
 ' The caption of a header; the mouse over it is over the header (MouseEnterElement, selection).
 Public Class HeaderTextUIElement
     Inherits TextUIElement
@@ -251,6 +250,7 @@ Public Class HeaderTextUIElement
     End Property
 End Class
 
+' A column, group or band header: its caption, and the sort indicator of a sorted column.
 Public Class HeaderUIElement
     Inherits UIElement
 
@@ -669,17 +669,12 @@ End Class
 Public Class SplitterIntersectionUIElement
     Inherits UIElement
 
-    Private _colSplitter As SplitterUIElement
-    Private _rowSplitter As SplitterUIElement
-
     Friend Sub New(ByVal parent As UIElement, ByVal colSplitter As SplitterUIElement, ByVal rowSplitter As SplitterUIElement)
         MyBase.New(parent)
         Me.Initialize(colSplitter, rowSplitter)
     End Sub
 
     Friend Sub Initialize(ByVal colSplitter As SplitterUIElement, ByVal rowSplitter As SplitterUIElement)
-        Me._colSplitter = colSplitter
-        Me._rowSplitter = rowSplitter
         Me.Rect = Rectangle.Intersect(colSplitter.Rect, rowSplitter.Rect)
     End Sub
 
@@ -742,8 +737,9 @@ Public Class ColSplitBoxUIElement
     ' Splits the first region where the box was dropped.
     Protected Overrides Sub SplitAt(ByVal point As Point, ByVal down As Point)
         Dim region As ColScrollRegion = CType(Me._regions.FirstVisibleRegion, ColScrollRegion)
+        If region Is Nothing Then Return
         Dim extent As Integer = point.X - region.Origin
-        If region Is Nothing OrElse extent <= 0 OrElse extent >= region.Extent Then Return
+        If extent <= 0 OrElse extent >= region.Extent Then Return
         region.Split(extent)
     End Sub
 End Class
@@ -766,8 +762,9 @@ Public Class RowSplitBoxUIElement
 
     Protected Overrides Sub SplitAt(ByVal point As Point, ByVal down As Point)
         Dim region As RowScrollRegion = CType(Me._regions.FirstVisibleRegion, RowScrollRegion)
+        If region Is Nothing Then Return
         Dim extent As Integer = point.Y - region.Origin
-        If region Is Nothing OrElse extent <= 0 OrElse extent >= region.Extent Then Return
+        If extent <= 0 OrElse extent >= region.Extent Then Return
         region.Split(extent)
     End Sub
 End Class

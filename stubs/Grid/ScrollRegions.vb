@@ -50,6 +50,12 @@ Public MustInherit Class ScrollRegionsCollectionBase
             Return Me.MaxRegions <= 0 OrElse Me.Count < Me.MaxRegions
         End Get
     End Property
+
+    Friend Sub RegenerateRegion()
+        For Each region As ScrollRegionBase In Me.List.ToArray()
+            region.RegenerateRegion()
+        Next
+    End Sub
 End Class
 
 Public Class RowScrollRegionsCollection
@@ -76,12 +82,6 @@ Public Class RowScrollRegionsCollection
             rsr.SetDirty(True)
         Next
     End Sub
-
-    Friend Sub RegenerateRegion()
-        For Each rsr As RowScrollRegion In Me.List.ToArray()
-            rsr.RegenerateRegion()
-        Next
-    End Sub
 End Class
 
 Public Class ColScrollRegionsCollection
@@ -102,12 +102,6 @@ Public Class ColScrollRegionsCollection
             Return Me.Layout.MaxColScrollRegions
         End Get
     End Property
-
-    Friend Sub RegenerateRegion()
-        For Each csr As ColScrollRegion In Me.List.ToArray()
-            csr.RegenerateRegion()
-        Next
-    End Sub
 
     ' Rebuilds every region's visible headers before the data area lays its regions out.
     Friend Sub ye()
@@ -754,27 +748,17 @@ Friend Class ScrollViewStyle
     End Sub
 End Class
 
-' Counts the rows a band's child rows can scroll (child bands are not shown by this grid's view).
+' Tells its owner when the rows it scrolls are set (child bands are not shown by this grid's view).
 Public Class ScrollableRowCountManager
-    Private _parent As ScrollableRowCountManager
     Private _owner As IScrollableChildBand
-    Private _rows As RowsCollection
 
     Friend Sub New(ByVal parent As ScrollableRowCountManager, ByVal owner As IScrollableChildBand, ByVal isChildBand As Boolean)
-        Me._parent = parent
         Me._owner = owner
     End Sub
 
     Friend Sub SetDataList(ByVal rows As RowsCollection)
-        Me._rows = rows
         Me._owner.OnScrollableRowCountChanged()
     End Sub
-
-    Friend ReadOnly Property ScrollableRowCount() As Integer
-        Get
-            Return If(Me._rows Is Nothing, 0, Me._rows.VisibleRowCount)
-        End Get
-    End Property
 End Class
 
 Public Interface IScrollableChildBand

@@ -419,7 +419,7 @@ Public Class ComboDisplayControl
 
     Friend Sub New(ByVal combo As UltraCombo)
         Me._combo = combo
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.Selectable, False)
+        Me.SetStyle(ControlStyles.Selectable, False)
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.OptimizedDoubleBuffer, True)
         Me.Visible = False
     End Sub

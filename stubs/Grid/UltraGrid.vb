@@ -248,7 +248,7 @@ Public Class UltraGrid
         Dim e As New BeforeRowsDeletedEventArgs(rows, displayPrompt)
         Me.RaiseGridEvent(GridEventIds.BeforeRowsDeleted, e)
         If e.Cancel Then Return False
-        If e.DisplayPromptMsg AndAlso MessageBox.Show(Me, String.Format("You have selected {0} row(s) for deletion." & Environment.NewLine & "Choose Yes to delete the row(s) or No to exit.", rows.Length), Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return False
+        If e.DisplayPromptMsg AndAlso MessageBox.Show(Me, Global.Infragistics.Shared.SR.GetString("DeleteRowsPrompt", rows.Length), Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return False
         If Me._activeCell IsNot Nothing AndAlso Array.IndexOf(rows, Me._activeCell.Row) >= 0 Then
             Me._activeCell.TryExitEditMode(True)
             Me._activeCell = Nothing

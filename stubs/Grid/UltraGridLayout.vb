@@ -32,7 +32,6 @@ Public Class UltraGridLayout
     Private _autoFitColumns As Boolean
     Private _maxColScrollRegions As Integer = 10
     Private _maxRowScrollRegions As Integer = 10
-    Private _interBandSpacing As Integer = 0
     Private _cellChildElementsCacheVersion As Integer
     Private _metricsDirty As Boolean = True
 
@@ -414,16 +413,6 @@ Public Class UltraGridLayout
         End Set
     End Property
 
-    Public Property InterBandSpacing() As Integer
-        Get
-            Return Me._interBandSpacing
-        End Get
-        Set(ByVal value As Integer)
-            Me._interBandSpacing = value
-            Me.DirtyMetrics()
-        End Set
-    End Property
-
     Public ReadOnly Property AddNewBox() As AddNewBox
         Get
             If Me._addNewBox Is Nothing Then Me._addNewBox = New AddNewBox(Me)
@@ -749,13 +738,6 @@ Public Class UltraGridLayout
 
     Friend Sub DirtyChildBandOrigins(ByVal band As UltraGridBand)
         Me.DirtyMetrics()
-    End Sub
-
-    ' Shows and hides column and row scrollbars after the regions changed size.
-    Friend Sub PositionScrollbars(ByVal resetScroll As Boolean)
-        For Each rsr As RowScrollRegion In Me._rowScrollRegions
-            rsr.PositionScrollbar(resetScroll)
-        Next
     End Sub
 #End Region
 

@@ -13,13 +13,6 @@ Namespace Global.System.Data.OleDb
 
         Private m_Sqlite As SqliteConnection
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal connectionString As String)
-            m_ConnectionString = connectionString
-        End Sub
-
         Public Overrides Property ConnectionString() As String
             Get
                 Return m_ConnectionString

@@ -1,10 +1,6 @@
-Imports System.Collections.Generic
-Imports System.Globalization
 Imports System.Linq
 Imports System.Windows.Forms
 Imports Infragistics.Win.UltraWinGrid
-Imports Infragistics.Win.UltraWinToolbars
-Imports Mono.Data.Sqlite
 
 ''' <summary>
 ''' The recipe editor as the main window's recipe toolbar opens it, on a fresh database: each test
@@ -21,17 +17,10 @@ Public Class EditTests
     End Sub
 
     ''' <summary>
-    ''' Clicks a tool as the mouse does.
-    ''' </summary>
-    Private Shared Sub Click(ByVal manager As UltraToolbarsManager, ByVal key As String)
-        ProgramFolder.Run(manager.Tools(key), "OnClick")
-    End Sub
-
-    ''' <summary>
     ''' Clicks the recipe tool and runs work in FormEdit once it is shown, on its Ingredients tab.
     ''' </summary>
     Private Sub Edit(ByVal tool As String, ByVal work As Action(Of FormEdit))
-        ProgramFolder.OnDialog(Sub() Click(main.utmRecipe, tool), Function(f) TypeOf f Is FormEdit,
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmRecipe, tool), Function(f) TypeOf f Is FormEdit,
             Sub(f)
                 Dim form As FormEdit = CType(f, FormEdit)
                 form.UltraDockManager1.PaneFromControl(form.PanelIngredients).Activate()
@@ -65,29 +54,10 @@ Public Class EditTests
             .Select(Function(r) r.Cells("Ingred_Num").Text & " " & r.Cells("Fraction").Text & " " & r.Cells("Food_Descr").Text).ToArray()
     End Function
 
-    ''' <summary>
-    ''' The rows the query reads from the program's database file, columns joined by "|"; @code is
-    ''' the recipe code, Pancakes by default.
-    ''' </summary>
-    Private Function Rows(ByVal sql As String, Optional ByVal code As Integer = 1) As String()
-        Dim result As New List(Of String)
-        Using connection As New SqliteConnection("Data Source=" & Path.Combine(program.Folder, "CyveBex.mdb") & ";FailIfMissing=True"), command As SqliteCommand = connection.CreateCommand()
-            connection.Open()
-            command.CommandText = sql
-            command.Parameters.AddWithValue("@code", code)
-            Using reader As SqliteDataReader = command.ExecuteReader()
-                While reader.Read()
-                    result.Add(String.Join("|", Enumerable.Range(0, reader.FieldCount).Select(Function(i) Convert.ToString(reader.GetValue(i), CultureInfo.InvariantCulture))))
-                End While
-            End Using
-        End Using
-        Return result.ToArray()
-    End Function
-
     Private Function Recipe(ByVal code As Integer) As String()
-        Return Rows("SELECT Recipe, Servings FROM Recipe WHERE Recipe_Cod = @code", code) _
-            .Concat(Rows("SELECT Ingred_Num, Food_Descr, Unit, Fraction, Quantity, Food_Code FROM Ingredient WHERE Recipe_Cod = @code ORDER BY Ingred_Num", code)) _
-            .Concat(Rows("SELECT Recipe_Grp, Recipe_Typ FROM Recipe_Type_Res WHERE Recipe_Cod = @code ORDER BY Recipe_Grp", code)).ToArray()
+        Return program.Sql("SELECT Recipe, Servings FROM Recipe WHERE Recipe_Cod = @code", code) _
+            .Concat(program.Sql("SELECT Ingred_Num, Food_Descr, Unit, Fraction, Quantity, Food_Code FROM Ingredient WHERE Recipe_Cod = @code ORDER BY Ingred_Num", code)) _
+            .Concat(program.Sql("SELECT Recipe_Grp, Recipe_Typ FROM Recipe_Type_Res WHERE Recipe_Cod = @code ORDER BY Recipe_Grp", code)).ToArray()
     End Function
 
     <Fact>
@@ -106,7 +76,7 @@ Public Class EditTests
                         AddIngredient(form, "tomatoes", "cup", "2")
                         AddIngredient(form, "water", "cup", "1 1/2")
                         Assert.Equal({"1 2 tomatoes", "2 1 1/2 water", "3  "}, Ingredients(form))
-                        Click(form.utmEditRecipe, "Save")
+                        ProgramFolder.Click(form.utmEditRecipe, "Save")
                     End Sub)
 
         Assert.Equal({"Tomato Soup|1", "1|tomatoes|cup|2|2|0", "2|water|cup|1 1/2|1.5|0", "Course|Main Dish", "Cuisine|(None)"}, Recipe(6))
@@ -120,29 +90,29 @@ Public Class EditTests
         Edit("Copy", Sub(form)
                          Assert.Equal("Copy Recipe: Copy of Pancakes", form.Text)
                          Assert.Equal(CheckState.Checked, form.TreeRecipeType.Nodes(0).Nodes("Course").Nodes("CourseBreakfast").CheckedState)
-                         Click(form.utmEditRecipe, "Save")
+                         ProgramFolder.Click(form.utmEditRecipe, "Save")
                      End Sub)
 
         Dim original() As String = Recipe(1)
         original(0) = "Copy of " & original(0)
         Assert.Equal(original, Recipe(6))
-        Assert.Equal(Rows("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code"), Rows("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code", 6))
+        Assert.Equal(program.Sql("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code"), program.Sql("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code", 6))
         Assert.Equal("Copy of Pancakes", main.gridRecipe.ActiveRow.Cells("Recipe").Value)
     End Sub
 
     <Fact>
     Public Sub EditedServingsAndFractionAreSavedTheFractionNormalised()
-        Dim calcium() As String = Rows("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code")
+        Dim calcium() As String = program.Sql("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code")
         Edit("Edit", Sub(form)
                          Assert.Equal("Edit Recipe: Pancakes", form.Text)
                          form.UMEIngredientsServings.Value = 8
                          Type(form.gridIngredient.Rows.GetRowAtVisibleIndex(0).Cells("Fraction"), "2 4/8")
                          Assert.Equal("1 2 1/2 all-purpose flour", Ingredients(form)(0))
-                         Click(form.utmEditRecipe, "Save")
+                         ProgramFolder.Click(form.utmEditRecipe, "Save")
                      End Sub)
 
         Assert.Equal({"Pancakes|8", "1|all-purpose flour|cup|2 1/2|2.5|20081"}, Recipe(1).Take(2))
-        Assert.NotEqual(calcium, Rows("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code"))
+        Assert.NotEqual(calcium, program.Sql("SELECT Calcium FROM Recipe WHERE Recipe_Cod = @code"))
         ' The main window shows the recipe again, still scaled to the 4 servings it was scaled to.
         Assert.Equal("Original Recipe makes 8 servings.", main.lblIngredients1.Text)
         Assert.StartsWith("1 1/4 cup all-purpose flour", main.UTEIngredients.Text.Trim())
@@ -150,17 +120,17 @@ Public Class EditTests
 
     <Fact>
     Public Sub CancelAfterChangesLeavesTheDatabaseAsItWas()
-        Dim before() As String = Rows("SELECT * FROM Recipe").Concat(Rows("SELECT * FROM Ingredient")).Concat(Rows("SELECT * FROM Recipe_Type_Res")).ToArray()
+        Dim before() As String = program.Sql("SELECT * FROM Recipe").Concat(program.Sql("SELECT * FROM Ingredient")).Concat(program.Sql("SELECT * FROM Recipe_Type_Res")).ToArray()
         Edit("Copy", Sub(form)
                          form.UTEGeneralRecipeTxt.Text = "Waffles"
                          form.TreeRecipeType.Nodes(0).Nodes("Course").Nodes("CourseBreakfast").CheckedState = CheckState.Unchecked
                          Type(form.gridIngredient.Rows.GetRowAtVisibleIndex(0).Cells("Fraction"), "3")
                          AddIngredient(form, "yeast", "tsp", "1")
-                         Click(form.utmEditRecipe, "Cancel")
+                         ProgramFolder.Click(form.utmEditRecipe, "Cancel")
                      End Sub)
         ProgramFolder.Run(main, "DatabaseUpdate")
 
-        Assert.Equal(before, Rows("SELECT * FROM Recipe").Concat(Rows("SELECT * FROM Ingredient")).Concat(Rows("SELECT * FROM Recipe_Type_Res")).ToArray())
+        Assert.Equal(before, program.Sql("SELECT * FROM Recipe").Concat(program.Sql("SELECT * FROM Ingredient")).Concat(program.Sql("SELECT * FROM Recipe_Type_Res")).ToArray())
         Assert.Equal(5, main.gridRecipe.Rows.Count)
     End Sub
 
@@ -168,15 +138,15 @@ Public Class EditTests
     Public Sub ARecipeWithEmptyFieldsLeftNullOpensAndSavesThemAsText()
         ' As rows of older databases and imported files without these fields hold them.
         program.CloseMain()
-        Rows("UPDATE Recipe SET Comment = NULL, Prep_Time = NULL, Cook_Time = NULL, Source = NULL, Preparat = NULL WHERE Recipe_Cod = @code")
+        program.Sql("UPDATE Recipe SET Comment = NULL, Prep_Time = NULL, Cook_Time = NULL, Source = NULL, Preparat = NULL WHERE Recipe_Cod = @code")
         main = program.OpenMain()
         Edit("Edit", Sub(form)
                          Assert.Equal("", form.UTEGeneralCommentTxt.Text & form.UTEPreparationTxt.Text)
                          form.UTEGeneralSourceTxt.Text = "Grandma"
-                         Click(form.utmEditRecipe, "Save")
+                         ProgramFolder.Click(form.utmEditRecipe, "Save")
                      End Sub)
 
-        Assert.Equal({"||||Grandma"}, Rows("SELECT Comment, Prep_Time, Cook_Time, Preparat, Source FROM Recipe WHERE Recipe_Cod = @code"))
+        Assert.Equal({"||||Grandma"}, program.Sql("SELECT Comment, Prep_Time, Cook_Time, Preparat, Source FROM Recipe WHERE Recipe_Cod = @code"))
     End Sub
 
     <Fact>
@@ -185,7 +155,7 @@ Public Class EditTests
                          Type(form.gridIngredient.Rows.GetRowAtVisibleIndex(0).Cells("Fraction"), "1 1/2 3")
                          Assert.Equal({"Edit Recipe"}, program.Boxes)
                          Assert.Equal(1.5, form.gridIngredient.Rows.GetRowAtVisibleIndex(0).Cells("Quantity").Value)
-                         Click(form.utmEditRecipe, "Save")
+                         ProgramFolder.Click(form.utmEditRecipe, "Save")
                      End Sub)
 
         Assert.Equal("1|all-purpose flour|cup|1 1/2|1.5|20081", Recipe(1)(1))
@@ -195,13 +165,13 @@ Public Class EditTests
     Public Sub MoveUpSwapsTheNumbersOfTwoIngredients()
         Edit("Edit", Sub(form)
                          form.gridIngredient.Rows.GetRowAtVisibleIndex(1).Activate()
-                         Click(form.utmEditIngredient, "Move Up")
+                         ProgramFolder.Click(form.utmEditIngredient, "Move Up")
                          Assert.Equal("sugar", form.gridIngredient.ActiveRow.Cells("Food_Descr").Value)
                          Assert.Equal({"1 1 sugar", "2 1 1/2 all-purpose flour"}, Ingredients(form).Take(2))
-                         Click(form.utmEditRecipe, "Save")
+                         ProgramFolder.Click(form.utmEditRecipe, "Save")
                      End Sub)
 
-        Assert.Equal({"1|sugar", "2|all-purpose flour", "3|salt"}, Rows("SELECT Ingred_Num, Food_Descr FROM Ingredient WHERE Recipe_Cod = @code ORDER BY Ingred_Num").Take(3))
+        Assert.Equal({"1|sugar", "2|all-purpose flour", "3|salt"}, program.Sql("SELECT Ingred_Num, Food_Descr FROM Ingredient WHERE Recipe_Cod = @code ORDER BY Ingred_Num").Take(3))
     End Sub
 
     <Fact>

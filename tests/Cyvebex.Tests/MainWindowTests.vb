@@ -1,15 +1,12 @@
 Imports System.Collections.Generic
 Imports System.Drawing
 Imports System.Drawing.Printing
-Imports System.Globalization
 Imports System.Linq
 Imports System.Reflection
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports Infragistics.Win.UltraWinGrid
-Imports Infragistics.Win.UltraWinToolbars
 Imports Infragistics.Win.UltraWinTree
-Imports Mono.Data.Sqlite
 
 ''' <summary>
 ''' The main window's jobs as a user starts them from the menu, a toolbar or the mouse, on a fresh
@@ -46,11 +43,6 @@ Public Class MainWindowTests
     End Function
 
 #Region "The user's hand"
-
-    Private Shared Sub Click(ByVal manager As UltraToolbarsManager, ByVal key As String)
-        ProgramFolder.Run(manager.Tools(key), "OnClick")
-        Application.DoEvents()
-    End Sub
 
     ''' <summary>
     ''' Presses and releases the left button at the point, as the n-th click.
@@ -92,7 +84,7 @@ Public Class MainWindowTests
     ''' </summary>
     Private Sub Rename(ByVal treeNode As UltraTreeNode, ByVal text As String)
         ClickNode(treeNode)
-        Click(main.utmRecipeType, "Edit")
+        ProgramFolder.Click(main.utmRecipeType, "Edit")
         main.TreeRecipeType.Controls.OfType(Of TextBox)().Single().Text = text
         treeNode.EndEdit(False)
     End Sub
@@ -129,10 +121,6 @@ Public Class MainWindowTests
 
 #Region "What the window shows and the file holds"
 
-    Private Shared Function Texts(ByVal nodes As TreeNodesCollection) As String()
-        Return nodes.Cast(Of UltraTreeNode)().Select(Function(n) n.Text).ToArray()
-    End Function
-
     Private Shared Function Lines(ByVal text As String) As String()
         Return text.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Trim()).ToArray()
     End Function
@@ -150,24 +138,6 @@ Public Class MainWindowTests
             Return CType(GetType(FormMain).GetProperty("mDoc", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), PrintDocument)
         End Get
     End Property
-
-    ''' <summary>
-    ''' Runs the statements on a database file of the program's folder and returns the first column
-    ''' of the rows the last one reads.
-    ''' </summary>
-    Private Function Sql(ByVal statements As String, Optional ByVal file As String = "CyveBex.mdb") As String()
-        Dim result As New List(Of String)
-        Using connection As New SqliteConnection("Data Source=" & Path.Combine(program.Folder, file) & ";FailIfMissing=True"), command As SqliteCommand = connection.CreateCommand()
-            connection.Open()
-            command.CommandText = statements
-            Using reader As SqliteDataReader = command.ExecuteReader()
-                While reader.Read()
-                    result.Add(Convert.ToString(reader.GetValue(0), CultureInfo.InvariantCulture))
-                End While
-            End Using
-        End Using
-        Return result.ToArray()
-    End Function
 
 #End Region
 
@@ -208,15 +178,15 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub NewAddsAGroupUnderTheRootAndATypeUnderTheGroupAndOpensItsName()
-        Click(main.utmRecipeType, "New")
+        ProgramFolder.Click(main.utmRecipeType, "New")
         Dim group As UltraTreeNode = main.TreeRecipeType.ActiveNode
         Assert.True(group.IsEditing)
         group.EndEdit(True)
-        Click(main.utmRecipeType, "New")
+        ProgramFolder.Click(main.utmRecipeType, "New")
 
-        Assert.Equal({"Course", "Cuisine", "New Group 1"}, Texts(main.TreeRecipeType.Nodes(0).Nodes))
-        Assert.Equal({"New Type 1"}, Texts(group.Nodes))
-        Assert.Equal({"(None)", "New Type 1"}, Sql("SELECT Recipe_Typ FROM Recipe_Type WHERE Recipe_Grp = 'New Group 1' ORDER BY 1"))
+        Assert.Equal({"Course", "Cuisine", "New Group 1"}, ProgramFolder.Texts(main.TreeRecipeType.Nodes(0).Nodes))
+        Assert.Equal({"New Type 1"}, ProgramFolder.Texts(group.Nodes))
+        Assert.Equal({"(None)", "New Type 1"}, program.Sql("SELECT Recipe_Typ FROM Recipe_Type WHERE Recipe_Grp = 'New Group 1' ORDER BY 1"))
     End Sub
 
     <Fact>
@@ -225,16 +195,16 @@ Public Class MainWindowTests
         Rename(Node("CourseDessert"), "Salad")
         Rename(Node("Cuisine"), "World Cuisine")
 
-        Assert.Equal({"Breakfast and Brunch", "Dessert", "Main Dish", "Salad"}, Texts(Node("Course").Nodes))
+        Assert.Equal({"Breakfast and Brunch", "Dessert", "Main Dish", "Salad"}, ProgramFolder.Texts(Node("Course").Nodes))
         Assert.Equal({"Edit Recipe Type"}, program.Boxes)
-        Assert.Equal({"Course|Breakfast and Brunch", "World Cuisine|American"}, Sql("SELECT Recipe_Grp || '|' || Recipe_Typ FROM Recipe_Type_Res WHERE Recipe_Cod = 1 ORDER BY 1"))
+        Assert.Equal({"Course|Breakfast and Brunch", "World Cuisine|American"}, program.Sql("SELECT Recipe_Grp || '|' || Recipe_Typ FROM Recipe_Type_Res WHERE Recipe_Cod = 1 ORDER BY 1"))
         Assert.Equal("World Cuisine", main.TreeRecipeType.ActiveNode.Text)
     End Sub
 
     <Fact>
     Public Sub DraggingATypeOntoAnotherGroupMovesItWithItsRecipesAndEscCancels()
         ClickNode(Node("CuisineFrench"))
-        Click(main.utmRecipeType, "Move")
+        ProgramFolder.Click(main.utmRecipeType, "Move")
         Dim filter As UltraTree_DropHightLight_DrawFilter_Class = CType(main.TreeRecipeType.DrawFilter, UltraTree_DropHightLight_DrawFilter_Class)
 
         Assert.Equal(DragDropEffects.None, Drag("OnDragOver", Node("Cuisine")).Effect)
@@ -250,10 +220,10 @@ Public Class MainWindowTests
         Drag("OnDragDrop", Node("Course"))
 
         Assert.Equal({"Move Recipe Type"}, program.Boxes)
-        Assert.Equal({"American", "Italian"}, Texts(Node("Cuisine").Nodes))
+        Assert.Equal({"American", "Italian"}, ProgramFolder.Texts(Node("Cuisine").Nodes))
         Assert.Same(Node("CourseFrench"), main.TreeRecipeType.ActiveNode)
         Assert.Equal("French Omelette", ActiveRecipe())
-        Assert.Equal({"Course|Breakfast", "Course|French"}, Sql("SELECT Recipe_Grp || '|' || Recipe_Typ FROM Recipe_Type_Res WHERE Recipe_Cod = 2 ORDER BY 1"))
+        Assert.Equal({"Course|Breakfast", "Course|French"}, program.Sql("SELECT Recipe_Grp || '|' || Recipe_Typ FROM Recipe_Type_Res WHERE Recipe_Cod = 2 ORDER BY 1"))
     End Sub
 
     ''' <summary>
@@ -268,8 +238,8 @@ Public Class MainWindowTests
         Assert.Equal(0, main.gridRecipe.Rows.VisibleRowCount)
         Assert.Equal("0 of 3 Recipes", Status())
         Assert.NotNull(Node("CourseBreakfast"))
-        Assert.Equal({"3", "4", "5"}, Sql("SELECT Recipe_Cod FROM Recipe ORDER BY 1"))
-        Assert.Empty(Sql("SELECT Recipe_Cod FROM Ingredient WHERE Recipe_Cod IN (1, 2) UNION SELECT Recipe_Cod FROM Recipe_Type_Res WHERE Recipe_Cod IN (1, 2)"))
+        Assert.Equal({"3", "4", "5"}, program.Sql("SELECT Recipe_Cod FROM Recipe ORDER BY 1"))
+        Assert.Empty(program.Sql("SELECT Recipe_Cod FROM Ingredient WHERE Recipe_Cod IN (1, 2) UNION SELECT Recipe_Cod FROM Recipe_Type_Res WHERE Recipe_Cod IN (1, 2)"))
     End Sub
 
     ''' <summary>
@@ -281,9 +251,9 @@ Public Class MainWindowTests
 
         main = Open()
 
-        Assert.Equal({"cui-sine", "Cuisine"}, Texts(main.TreeRecipeType.Nodes(0).Nodes))
-        Assert.Equal({"Breakfast", "Dessert", "Main Dish", "Salad"}, Texts(Node("cui-sine").Nodes))
-        Assert.Equal({"American", "French", "Italian"}, Texts(Node("Cuisine").Nodes))
+        Assert.Equal({"cui-sine", "Cuisine"}, ProgramFolder.Texts(main.TreeRecipeType.Nodes(0).Nodes))
+        Assert.Equal({"Breakfast", "Dessert", "Main Dish", "Salad"}, ProgramFolder.Texts(Node("cui-sine").Nodes))
+        Assert.Equal({"American", "French", "Italian"}, ProgramFolder.Texts(Node("Cuisine").Nodes))
         Assert.Equal({False, True}, {Node("cui-sine").Expanded, Node("Cuisine").Expanded})
     End Sub
 
@@ -294,17 +264,17 @@ Public Class MainWindowTests
     <Fact>
     Public Sub DeleteAsksThenRemovesTheRecipeAndSelectsTheNextOne()
         ClickRow(1)
-        Click(main.utmRecipe, "Delete")
+        ProgramFolder.Click(main.utmRecipe, "Delete")
         Assert.Equal(5, main.gridRecipe.Rows.Count)
 
         program.Answer = DialogResult.Yes
-        Click(main.utmMainMenu, "DeleteRecipe")
+        ProgramFolder.Click(main.utmMainMenu, "DeleteRecipe")
 
         Assert.Equal({"Delete Recipe", "Delete Recipe"}, program.Boxes)
         Assert.Equal("Chicken with Tomatoes and Rice", ActiveRecipe())
         Assert.Equal("Chicken with Tomatoes and Rice", main.lblGeneralRecipeVal.Text)
         Assert.Equal("4 of 4 Recipes", Status())
-        Assert.Empty(Sql("SELECT Recipe_Cod FROM Recipe WHERE Recipe_Cod = 2 UNION SELECT Recipe_Cod FROM Ingredient WHERE Recipe_Cod = 2 UNION SELECT Recipe_Cod FROM Recipe_Type_Res WHERE Recipe_Cod = 2"))
+        Assert.Empty(program.Sql("SELECT Recipe_Cod FROM Recipe WHERE Recipe_Cod = 2 UNION SELECT Recipe_Cod FROM Ingredient WHERE Recipe_Cod = 2 UNION SELECT Recipe_Cod FROM Recipe_Type_Res WHERE Recipe_Cod = 2"))
     End Sub
 
     <Fact>
@@ -314,20 +284,20 @@ Public Class MainWindowTests
 
         Assert.Equal("Original Recipe makes 4 servings.", main.lblIngredients1.Text)
         Assert.Equal({"1 1/8 cup all-purpose flour", "3/4 tbsp sugar", "3/8 tsp salt", "15/16 cup milk", "3/4 large egg", "2 1/4 tbsp butter, melted"}, Lines(main.UTEIngredients.Text))
-        Assert.Equal({"3"}, Sql("SELECT Scaled FROM Recipe WHERE Recipe_Cod = 1"))
+        Assert.Equal({"3"}, program.Sql("SELECT Scaled FROM Recipe WHERE Recipe_Cod = 1"))
     End Sub
 
     <Fact>
     Public Sub RecalcComputesEveryRecipesNutrientsFromItsIngredientsAndSavesThem()
         program.CloseMain()
-        Sql("UPDATE Recipe SET Energ_Kcal = 0, Protein = NULL")
+        program.Sql("UPDATE Recipe SET Energ_Kcal = 0, Protein = NULL")
         main = Open()
         program.Answer = DialogResult.Yes
 
-        Click(main.utmMainMenu, "Recalc")
+        ProgramFolder.Click(main.utmMainMenu, "Recalc")
 
-        Assert.Equal({"323.47", "335.17", "388.38", "78.08", "218.07"}, Sql("SELECT printf('%.2f', Energ_Kcal) FROM Recipe ORDER BY Recipe_Cod"))
-        Assert.Empty(Sql("SELECT Recipe_Cod FROM Recipe WHERE Protein IS NULL"))
+        Assert.Equal({"323.47", "335.17", "388.38", "78.08", "218.07"}, program.Sql("SELECT printf('%.2f', Energ_Kcal) FROM Recipe ORDER BY Recipe_Cod"))
+        Assert.Empty(program.Sql("SELECT Recipe_Cod FROM Recipe WHERE Protein IS NULL"))
         Assert.Equal("335.17", main.gridRecipe.Rows(1).Cells("Energ_Kcal").Text)
         Assert.Equal("5 of 5 Recipes", Status())
     End Sub
@@ -363,7 +333,7 @@ Public Class MainWindowTests
         AddHandler Document.PrintPage, Sub(s, e) pages.Add(main.currentPage)
 
         ' The preview's own Print button calls Print on the document it shows.
-        ProgramFolder.OnDialog(Sub() Click(main.utmRecipe, "Print Preview"), Function(f) TypeOf f Is PrintPreviewDialog,
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmRecipe, "Print Preview"), Function(f) TypeOf f Is PrintPreviewDialog,
                  Sub(f)
                      WaitFor(Function() pages.Count > 0)
                      Document.Print()
@@ -377,11 +347,11 @@ Public Class MainWindowTests
     <Fact>
     Public Sub PageSetupOpensAndPrintSendsThePagesToThePrinterAlsoAfterAPreview()
         Dim printed As New List(Of Boolean)
-        ProgramFolder.OnDialog(Sub() Click(main.utmMainMenu, "Page Setup"), Function(f) f.Text = "Page Setup", Sub(f) f.Close())
-        ProgramFolder.OnDialog(Sub() Click(main.utmMainMenu, "Print Preview"), Function(f) TypeOf f Is PrintPreviewDialog, Sub(f) WaitFor(Function() main.totalPages > 0))
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmMainMenu, "Page Setup"), Function(f) f.Text = "Page Setup", Sub(f) f.Close())
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmMainMenu, "Print Preview"), Function(f) TypeOf f Is PrintPreviewDialog, Sub(f) WaitFor(Function() main.totalPages > 0))
         AddHandler Document.PrintPage, Sub(s, e) printed.Add(Document.PrintController.IsPreview)
 
-        ProgramFolder.OnDialog(Sub() Click(main.utmMainMenu, "Print"), Function(f) f.Text = "Print", Sub(f) CType(f.AcceptButton, Button).PerformClick())
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmMainMenu, "Print"), Function(f) f.Text = "Print", Sub(f) CType(f.AcceptButton, Button).PerformClick())
 
         Assert.Equal({False, False}, printed)
         Assert.Empty(program.Boxes)
@@ -396,15 +366,15 @@ Public Class MainWindowTests
         ' As FormSearch (it hosts ReSize) stores the search.
         main.dsParameter.Param_Search.Rows(0)("LastSearch") = "apple"
 
-        Click(main.utmMainMenu, "SearchNext")
+        ProgramFolder.Click(main.utmMainMenu, "SearchNext")
         Assert.Equal("Carrot and Apple Salad", ActiveRecipe())
-        Click(main.utmRecipe, "Search Next")
+        ProgramFolder.Click(main.utmRecipe, "Search Next")
         Assert.Equal("Apple Crisp", ActiveRecipe())
-        Click(main.utmRecipe, "Search Next")
+        ProgramFolder.Click(main.utmRecipe, "Search Next")
         Assert.Equal({"Search"}, program.Boxes)
 
         ClickNode(Node("CuisineAmerican"))
-        Click(main.utmRecipe, "Search Next")
+        ProgramFolder.Click(main.utmRecipe, "Search Next")
         Assert.Equal("Apple Crisp", ActiveRecipe())
     End Sub
 
@@ -412,7 +382,7 @@ Public Class MainWindowTests
     Public Sub UnitsListsTheUnitsWithTheirMealMasterCodes()
         Dim units As String() = Nothing
 
-        ProgramFolder.OnDialog(Sub() Click(main.utmRecipe, "Units"), Function(f) TypeOf f Is FormUnit,
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmRecipe, "Units"), Function(f) TypeOf f Is FormUnit,
                  Sub(f) units = CType(f, FormUnit).lvwUnit.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToArray())
 
         Assert.Equal(main.dsParameter.Param_MMUnit.Rows.Count, units.Length)
@@ -421,11 +391,11 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub RestoreOpensItsDialogAndTheNextStartSwapsInTheBackup()
-        ProgramFolder.OnDialog(Sub() Click(main.utmMainMenu, "Restore"), Function(f) TypeOf f Is FormRestore, Sub(f) Assert.False(CType(f, FormRestore).btnRestore.Enabled))
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmMainMenu, "Restore"), Function(f) TypeOf f Is FormRestore, Sub(f) Assert.False(CType(f, FormRestore).btnRestore.Enabled))
         program.CloseMain()
         ' What FormRestore leaves behind: the chosen backup as NBBACKUP.MDB, and the marker.
         File.Copy(Path.Combine(program.Folder, "CyveBex.mdb"), Path.Combine(program.Folder, "NBBACKUP.MDB"))
-        Sql("UPDATE Recipe SET Recipe = 'Apple Pie' WHERE Recipe_Cod = 5", "NBBACKUP.MDB")
+        program.Sql("UPDATE Recipe SET Recipe = 'Apple Pie' WHERE Recipe_Cod = 5", file:="NBBACKUP.MDB")
         File.WriteAllText(Path.Combine(program.Folder, "RESTORE.ZZZ"), "")
 
         main = Open()
@@ -441,7 +411,7 @@ Public Class MainWindowTests
         End Using
         Dim about As String() = Nothing
 
-        ProgramFolder.OnDialog(Sub() Click(main.utmMainMenu, "HelpAbout"), Function(f) TypeOf f Is FormAbout, Sub(f) about = {CType(f, FormAbout).lblSplashVersion.Text, CType(f, FormAbout).lblSplashUses.Text})
+        ProgramFolder.OnDialog(Sub() ProgramFolder.Click(main.utmMainMenu, "HelpAbout"), Function(f) TypeOf f Is FormAbout, Sub(f) about = {CType(f, FormAbout).lblSplashVersion.Text, CType(f, FormAbout).lblSplashUses.Text})
 
         Assert.StartsWith("Recipe CyveBex Version ", about(0))
         Assert.Equal("Not registered. You can use this evaluation version 29 more times.", about(1))
@@ -450,9 +420,9 @@ Public Class MainWindowTests
     <Fact>
     Public Sub HelpAndWebItemsFailQuietlyWithoutAHelpViewerOrBrowser()
         For Each key As String In {"HelpContents", "Recipe CyveBex on the Web", "Technical Support on the Web", "License Agreement"}
-            Click(main.utmMainMenu, key)
+            ProgramFolder.Click(main.utmMainMenu, key)
         Next
-        Click(main.utmRecipe, "Help")
+        ProgramFolder.Click(main.utmRecipe, "Help")
 
         Assert.Empty(program.Boxes)
         Assert.True(main.Visible)
@@ -461,15 +431,15 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ExitClosesTheWindowAndCompactsTheDatabaseWhenTheOptionIsSet()
         program.CloseMain()
-        Sql("UPDATE Param_General SET DBCompactOnClose = 1; CREATE TABLE Filler AS SELECT randomblob(50000) FROM Food; DROP TABLE Filler")
-        Assert.NotEqual({"0"}, Sql("PRAGMA freelist_count"))
+        program.Sql("UPDATE Param_General SET DBCompactOnClose = 1; CREATE TABLE Filler AS SELECT randomblob(50000) FROM Food; DROP TABLE Filler")
+        Assert.NotEqual({"0"}, program.Sql("PRAGMA freelist_count"))
         main = Open()
 
-        Click(main.utmMainMenu, "Exit")
+        ProgramFolder.Click(main.utmMainMenu, "Exit")
 
         Assert.True(main.IsDisposed)
-        Assert.Equal({"0"}, Sql("PRAGMA freelist_count"))
-        Assert.Equal({"5"}, Sql("SELECT COUNT(*) FROM Recipe"))
+        Assert.Equal({"0"}, program.Sql("PRAGMA freelist_count"))
+        Assert.Equal({"5"}, program.Sql("SELECT COUNT(*) FROM Recipe"))
         Assert.False(File.Exists(Path.Combine(program.Folder, "TempDB.mdb")))
     End Sub
 

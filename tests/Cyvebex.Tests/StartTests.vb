@@ -1,8 +1,12 @@
 Imports System.Collections.Generic
+Imports System.Globalization
 Imports System.Linq
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports Infragistics.Win.UltraWinToolbars
+Imports Infragistics.Win.UltraWinTree
 Imports Microsoft.Win32
+Imports Mono.Data.Sqlite
 
 ''' <summary>
 ''' The program's install folder as a test sees it: a fresh folder holding the program and a fresh
@@ -74,6 +78,37 @@ Friend NotInheritable Class ProgramFolder
     End Function
 
     ''' <summary>
+    ''' Clicks a tool as the mouse does.
+    ''' </summary>
+    Friend Shared Sub Click(ByVal manager As UltraToolbarsManager, ByVal key As String)
+        Run(manager.Tools(key), "OnClick")
+        Application.DoEvents()
+    End Sub
+
+    Friend Shared Function Texts(ByVal nodes As TreeNodesCollection) As String()
+        Return nodes.Cast(Of UltraTreeNode)().Select(Function(n) n.Text).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Runs the statements on a database file of the program's folder and returns the rows the last
+    ''' one reads, columns joined by "|"; @code is a recipe code, Pancakes by default.
+    ''' </summary>
+    Friend Function Sql(ByVal statements As String, Optional ByVal code As Integer = 1, Optional ByVal file As String = "CyveBex.mdb") As String()
+        Dim result As New List(Of String)
+        Using connection As New SqliteConnection("Data Source=" & Path.Combine(Folder, file) & ";FailIfMissing=True"), command As SqliteCommand = connection.CreateCommand()
+            connection.Open()
+            command.CommandText = statements
+            command.Parameters.AddWithValue("@code", code)
+            Using reader As SqliteDataReader = command.ExecuteReader()
+                While reader.Read()
+                    result.Add(String.Join("|", Enumerable.Range(0, reader.FieldCount).Select(Function(i) Convert.ToString(reader.GetValue(i), CultureInfo.InvariantCulture))))
+                End While
+            End Using
+        End Using
+        Return result.ToArray()
+    End Function
+
+    ''' <summary>
     ''' Runs action, which opens a modal dialog that isDialog picks out; work then runs on the shown
     ''' dialog, which is closed afterwards unless work closed it.
     ''' </summary>
@@ -118,10 +153,6 @@ Public Class StartTests
         program.Dispose()
     End Sub
 
-    Private Shared Function Texts(ByVal nodes As Infragistics.Win.UltraWinTree.TreeNodesCollection) As String()
-        Return nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Select(Function(n) n.Text).ToArray()
-    End Function
-
     Private Shared Function VisibleRecipes(ByVal main As FormMain) As String()
         Return Enumerable.Range(0, main.gridRecipe.Rows.VisibleRowCount).Select(Function(i) CStr(main.gridRecipe.Rows.GetRowAtVisibleIndex(i).Cells("Recipe").Value)).ToArray()
     End Function
@@ -132,9 +163,9 @@ Public Class StartTests
 
         Dim root As Infragistics.Win.UltraWinTree.UltraTreeNode = main.TreeRecipeType.Nodes(0)
         Assert.Equal("All Recipes", root.Text)
-        Assert.Equal({"Course", "Cuisine"}, Texts(root.Nodes))
-        Assert.Equal({"Breakfast", "Dessert", "Main Dish", "Salad"}, Texts(root.Nodes(0).Nodes))
-        Assert.Equal({"American", "French", "Italian"}, Texts(root.Nodes(1).Nodes))
+        Assert.Equal({"Course", "Cuisine"}, ProgramFolder.Texts(root.Nodes))
+        Assert.Equal({"Breakfast", "Dessert", "Main Dish", "Salad"}, ProgramFolder.Texts(root.Nodes(0).Nodes))
+        Assert.Equal({"American", "French", "Italian"}, ProgramFolder.Texts(root.Nodes(1).Nodes))
         Assert.Equal({"Pancakes", "French Omelette", "Chicken with Tomatoes and Rice", "Carrot and Apple Salad", "Apple Crisp"}, VisibleRecipes(main))
         Assert.Equal("5 of 5 Recipes", main.UltraStatusBar1.Panels("TextPanel").Text)
         Assert.Equal("Pancakes", main.lblGeneralRecipeVal.Text)
@@ -187,8 +218,8 @@ Public Class StartTests
 
         Assert.Equal("Tomato Soup", main.dvRecipe(main.dvRecipe.Find(6))("Recipe"))
         Assert.Equal({"tomatoes", "water"}, main.dsRecipe.Ingredient.Select("Recipe_Cod = 6", "Ingred_Num").Select(Function(r) CStr(r("Food_Descr"))).ToArray())
-        Assert.Equal({"Cuisine", "Meal"}, Texts(main.TreeRecipeType.Nodes(0).Nodes))
-        Assert.Equal({"Breakfast", "Dessert", "Main Dish", "Salad"}, Texts(main.TreeRecipeType.Nodes(0).Nodes(1).Nodes))
+        Assert.Equal({"Cuisine", "Meal"}, ProgramFolder.Texts(main.TreeRecipeType.Nodes(0).Nodes))
+        Assert.Equal({"Breakfast", "Dessert", "Main Dish", "Salad"}, ProgramFolder.Texts(main.TreeRecipeType.Nodes(0).Nodes(1).Nodes))
         Assert.Empty(main.dsRecipeTypeTree.Recipe_Type_Res.Select("Recipe_Grp = 'Course'"))
         Assert.Equal({1, 2, 3, 4, 5, 6}, main.dsRecipeTypeTree.Recipe_Type_Res.Select("Recipe_Grp = 'Meal'", "Recipe_Cod").Select(Function(r) CInt(r("Recipe_Cod"))).ToArray())
     End Sub

@@ -72,7 +72,6 @@ namespace Infragistics.Win
 	// What an element asks to have resolved; the props still unresolved shrink as they are filled.
 	public partial class AppearanceRequest
 	{
-		private Type context;
 		private AppearancePropFlags requestedProps;
 		private AppearancePropFlags unresolvedProps;
 		private AppearancePropFlags allowedProps;
@@ -80,13 +79,10 @@ namespace Infragistics.Win
 
 		public AppearanceRequest( Type context, AppearancePropFlags requestedProps )
 		{
-			this.context = context;
 			this.requestedProps = requestedProps;
 			this.unresolvedProps = requestedProps;
 			this.allowedProps = requestedProps;
 		}
-
-		public Type Context { get { return this.context; } }
 
 		public AppearancePropFlags RequestedProps { get { return this.requestedProps; } }
 
@@ -150,14 +146,9 @@ namespace Infragistics.Win
 		[AttributeUsage( AttributeTargets.Class )]
 		public sealed class ValueListBindableAttribute : Attribute
 		{
-			private bool bindable;
-
 			public ValueListBindableAttribute( bool bindable )
 			{
-				this.bindable = bindable;
 			}
-
-			public bool Bindable { get { return this.bindable; } }
 		}
 	}
 

@@ -21,8 +21,6 @@ namespace Infragistics.Shared
 			this.key = key;
 		}
 
-		public Type LicensedType { get { return this.type; } }
-
 		public override string LicenseKey { get { return this.key; } }
 
 		public override void Dispose()
@@ -45,48 +43,25 @@ namespace Infragistics.Shared
 
 	public abstract partial class UltraProductInfoBase
 	{
-		private string productName;
-
 		protected UltraProductInfoBase( string productName )
 		{
-			this.productName = productName;
 		}
-
-		public string ProductName { get { return this.productName; } }
 	}
 
 	public partial class UltraProductInfo : UltraProductInfoBase
 	{
-		private string productId;
-		private string code;
-		private Guid guid;
-		private bool isSuite;
-		private int majorVersion;
-		private int minorVersion;
-
 		public UltraProductInfo( string productName, string productId, string code, Guid guid, bool isSuite, int majorVersion, int minorVersion )
 			: base( productName )
 		{
-			this.productId = productId;
-			this.code = code;
-			this.guid = guid;
-			this.isSuite = isSuite;
-			this.majorVersion = majorVersion;
-			this.minorVersion = minorVersion;
 		}
 	}
 
 	[AttributeUsage( AttributeTargets.Class, AllowMultiple = false, Inherited = false )]
 	public abstract partial class UltraLicenseAttributeBase : Attribute
 	{
-		private string productName;
-
 		protected UltraLicenseAttributeBase( string productName )
 		{
-			this.productName = productName;
 		}
-
-		public string ProductName { get { return this.productName; } }
 
 		public abstract UltraProductInfoBase[] LicensedWithProducts { get; }
 	}

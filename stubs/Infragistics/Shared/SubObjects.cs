@@ -40,15 +40,14 @@ namespace Infragistics.Shared
 			return null;
 		}
 
-		// The first change in the chain (this one included) raised by the given source.
+		// The first change in the chain (this one included) raised by the given source; the change
+		// that started the chain when no change is (so null finds the start).
 		public PropChangeInfo FindTrigger( object source )
 		{
-			for ( PropChangeInfo info = this; info != null; info = info.trigger )
-			{
-				if ( info.source == source )
-					return info;
-			}
-			return null;
+			PropChangeInfo info = this;
+			while ( info.source != source && info.trigger != null )
+				info = info.trigger;
+			return info;
 		}
 	}
 
@@ -134,8 +133,6 @@ namespace Infragistics.Shared
 		protected virtual void OnSubObjectPropChanged( PropChangeInfo propChange )
 		{
 		}
-
-		protected bool HasListeners { get { return this.SubObjectPropChanged != null; } }
 
 		protected virtual void NotifyPropChange( object propId, PropChangeInfo trigger )
 		{

@@ -15,8 +15,7 @@ namespace Infragistics.Win.UltraWinDock
 	public abstract class DockablePaneBase : KeyedSubObjectBase, ISerializable
 	{
 		private Guid internalId = Guid.NewGuid();
-		private Guid floatingParentId, dockedParentId;
-		private int floatingIndex = -1, dockedIndex = -1;
+		private Guid dockedParentId;
 		private string text, textTab, toolTipCaption, toolTipTab;
 		private Size size;
 		private bool closed;
@@ -43,10 +42,7 @@ namespace Infragistics.Win.UltraWinDock
 		protected DockablePaneBase( Guid internalId, Guid floatingParentId, int floatingIndex, Guid dockedParentId, int dockedIndex )
 		{
 			this.internalId = internalId;
-			this.floatingParentId = floatingParentId;
-			this.floatingIndex = floatingIndex;
 			this.dockedParentId = dockedParentId;
-			this.dockedIndex = dockedIndex;
 		}
 
 		protected DockablePaneBase( SerializationInfo info, StreamingContext context )
@@ -793,11 +789,6 @@ namespace Infragistics.Win.UltraWinDock
 		internal Size MaximumSizeResolved
 		{
 			get { return this.Manager != null && this.Manager.HostControl != null ? Screen.FromControl( this.Manager.HostControl ).WorkingArea.Size : Size.Empty; }
-		}
-
-		internal protected override bool CanParent( DockablePaneBase pane )
-		{
-			return base.CanParent( pane );
 		}
 
 		internal protected override DockablePaneBase CreateNewPane()

@@ -33,12 +33,7 @@ namespace Infragistics.Win.UltraWinDock
 
 		private DefaultableBoolean Resolve( Func<PaneSettings, DefaultableBoolean> get )
 		{
-			foreach ( PaneSettings settings in this.Chain )
-			{
-				if ( get( settings ) != DefaultableBoolean.Default )
-					return get( settings );
-			}
-			return DefaultableBoolean.True;
+			return this.Resolve( get, DefaultableBoolean.Default, DefaultableBoolean.True );
 		}
 
 		private T Resolve<T>( Func<PaneSettings, T> get, T unset, T fallback )

@@ -171,11 +171,6 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 		{
 			return this.MaskedEdit.PerformAction( (MaskedEditAction)actionCode, shiftKeyDown, ctlKeyDown );
 		}
-
-		internal void Spin( int delta )
-		{
-			this.MaskedEdit.MaskEditor.Spin( delta );
-		}
 	}
 
 	// Half of the spin buttons: a click steps the value up or down by one.
@@ -191,7 +186,7 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 		protected override void OnElementClick()
 		{
 			base.OnElementClick();
-			( (MaskedEditControlUIElement)this.Parent ).Spin( this.delta );
+			( (UltraMaskedEdit)this.Control ).MaskEditor.Spin( this.delta );
 		}
 
 		protected override void DrawForeground( ref UIElementDrawParams drawParams )

@@ -95,7 +95,6 @@ namespace Infragistics.Win.UltraWinStatusBar
 	[ToolboxItem( true )]
 	public class UltraStatusBar : UltraControlBase, IImageListProvider
 	{
-		private const int PanelSpacing = 2;
 		private UltraStatusPanelsCollection panels;
 		private AppearancesCollection appearances;
 		private UltraStatusBarUIElement element;

@@ -10,15 +10,10 @@ namespace Infragistics.Win
 	public enum DrawPhase
 	{
 		None = 0,
-		BeforeDrawElement = 1, AfterDrawElement = 2,
-		BeforeDrawBackColor = 4, AfterDrawBackColor = 8,
-		BeforeDrawImageBackground = 16, AfterDrawImageBackground = 32,
-		BeforeDrawBorders = 64, AfterDrawBorders = 128,
-		BeforeDrawForeground = 256, AfterDrawForeground = 512,
-		BeforeDrawChildElements = 1024, AfterDrawChildElements = 2048
+		AfterDrawElement = 2
 	}
 
-	// Asked which phases of an element it wants; true from a Before phase skips that phase.
+	// Asked which phases of an element it wants, then called to draw them.
 	public interface IUIElementDrawFilter
 	{
 		DrawPhase GetPhasesToFilter( ref UIElementDrawParams drawParams );

@@ -150,68 +150,13 @@ namespace Infragistics.Win.UltraWinTree
 				this.Node.ResolveAppearance( ref appearance, ref requestedProps );
 		}
 
-		#region DrawFilter
-
-		private delegate void Phase( ref UIElementDrawParams drawParams );
-
-		private DrawPhase filterPhases;
-		private bool drawnByFilter;
-
-		private bool Filter( DrawPhase phase, ref UIElementDrawParams drawParams )
-		{
-			return ( this.filterPhases & phase ) != 0 && this.Tree.DrawFilter.DrawElement( phase, ref drawParams );
-		}
-
-		// Draws the phase unless the filter drew it (or the whole row) before it.
-		private void DrawFiltered( DrawPhase before, DrawPhase after, Phase draw, ref UIElementDrawParams drawParams )
-		{
-			if ( this.drawnByFilter || this.Filter( before, ref drawParams ) )
-				return;
-			draw( ref drawParams );
-			this.Filter( after, ref drawParams );
-		}
-
-		// The first call of each drawing: the tree's filter says which phases of this row it wants.
-		protected override bool DrawTheme( ref UIElementDrawParams drawParams )
-		{
-			IUIElementDrawFilter filter = this.Tree.DrawFilter;
-			this.filterPhases = filter != null ? filter.GetPhasesToFilter( ref drawParams ) : DrawPhase.None;
-			this.drawnByFilter = this.Filter( DrawPhase.BeforeDrawElement, ref drawParams );
-			return false;
-		}
-
-		protected override void DrawBackColor( ref UIElementDrawParams drawParams )
-		{
-			this.DrawFiltered( DrawPhase.BeforeDrawBackColor, DrawPhase.AfterDrawBackColor, base.DrawBackColor, ref drawParams );
-		}
-
-		protected override void DrawImageBackground( ref UIElementDrawParams drawParams )
-		{
-			this.DrawFiltered( DrawPhase.BeforeDrawImageBackground, DrawPhase.AfterDrawImageBackground, base.DrawImageBackground, ref drawParams );
-		}
-
-		protected override void DrawBorders( ref UIElementDrawParams drawParams )
-		{
-			this.DrawFiltered( DrawPhase.BeforeDrawBorders, DrawPhase.AfterDrawBorders, base.DrawBorders, ref drawParams );
-		}
-
-		protected override void DrawForeground( ref UIElementDrawParams drawParams )
-		{
-			this.DrawFiltered( DrawPhase.BeforeDrawForeground, DrawPhase.AfterDrawForeground, base.DrawForeground, ref drawParams );
-		}
-
-		protected override void DrawChildElements( ref UIElementDrawParams drawParams )
-		{
-			this.DrawFiltered( DrawPhase.BeforeDrawChildElements, DrawPhase.AfterDrawChildElements, base.DrawChildElements, ref drawParams );
-		}
-
+		// The tree's draw filter may draw over the finished row.
 		protected override void OnAfterDraw( ref UIElementDrawParams drawParams )
 		{
-			if ( !this.drawnByFilter )
-				this.Filter( DrawPhase.AfterDrawElement, ref drawParams );
+			IUIElementDrawFilter filter = this.Tree.DrawFilter;
+			if ( filter != null && ( filter.GetPhasesToFilter( ref drawParams ) & DrawPhase.AfterDrawElement ) != 0 )
+				filter.DrawElement( DrawPhase.AfterDrawElement, ref drawParams );
 		}
-
-		#endregion DrawFilter
 
 		// Left to right as the node was measured: pre-node area (one indent), check box, image, text.
 		protected override void PositionChildElements()

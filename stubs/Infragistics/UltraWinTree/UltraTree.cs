@@ -41,7 +41,7 @@ namespace Infragistics.Win.UltraWinTree
 
 		private IUIElementDrawFilter drawFilter;
 
-		// Consulted for each phase of drawing a node row (TreeNodeUIElement).
+		// Consulted once each node row is drawn (TreeNodeUIElement).
 		[ Browsable( false ) ]
 		[ DesignerSerializationVisibility( DesignerSerializationVisibility.Hidden ) ]
 		public IUIElementDrawFilter DrawFilter

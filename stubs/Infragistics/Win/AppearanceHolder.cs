@@ -96,8 +96,6 @@ namespace Infragistics.Win
 			this.imageListProvider = imageListProvider;
 		}
 
-		public IImageListProvider ImageListProvider { get { return this.imageListProvider; } }
-
 		public AppearanceBase this[int index] { get { return (AppearanceBase)this.GetItem( index ); } }
 
 		public AppearanceBase this[string key] { get { return (AppearanceBase)this.GetItem( key ); } }

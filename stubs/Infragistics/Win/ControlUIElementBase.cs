@@ -60,10 +60,6 @@ namespace Infragistics.Win
 
 		public bool HasCapture { get { return this.captureElement != null; } }
 
-		public UIElement ElementWithCapture { get { return this.captureElement; } }
-
-		public UIElement LastElementEntered { get { return this.lastElementEntered; } }
-
 		public override bool Enabled
 		{
 			get { return base.Enabled && ( this.control == null || this.control.Enabled ); }

@@ -33,8 +33,6 @@ namespace Infragistics.Win
 		private EmbeddableEditorOwnerBase hookedOwner;
 
 		public event EventHandler ValueChanged;
-		public event EventHandler AfterEnterEditMode;
-		public event EventHandler AfterExitEditMode;
 		public event EventHandler<BeforeExitEditModeEventArgs> BeforeExitEditMode;
 		public event KeyEventHandler KeyDown;
 		public event KeyEventHandler KeyUp;
@@ -144,13 +142,7 @@ namespace Infragistics.Win
 				return false;
 			if ( this.IsDroppedDown )
 				this.CloseUp();
-			if ( this.hookedOwner != null )
-			{
-				this.hookedOwner.KeyDown -= new KeyEventHandler( this.OwnerKeyDown );
-				this.hookedOwner.KeyUp -= new KeyEventHandler( this.OwnerKeyUp );
-				this.hookedOwner.KeyPress -= new KeyPressEventHandler( this.OwnerKeyPress );
-				this.hookedOwner = null;
-			}
+			this.UnhookOwnerKeys();
 			EmbeddableUIElementBase element = this.elementBeingEdited;
 			this.isInEditMode = false;
 			if ( element.Owner != null )
@@ -164,9 +156,6 @@ namespace Infragistics.Win
 
 		protected virtual void OnAfterEnterEditMode()
 		{
-			EventHandler handler = this.AfterEnterEditMode;
-			if ( handler != null )
-				handler( this, EventArgs.Empty );
 		}
 
 		protected virtual void OnBeforeExitEditMode( ref bool cancel, bool forceExit, bool applyChanges )
@@ -182,9 +171,6 @@ namespace Infragistics.Win
 
 		protected virtual void OnAfterExitEditMode()
 		{
-			EventHandler handler = this.AfterExitEditMode;
-			if ( handler != null )
-				handler( this, EventArgs.Empty );
 		}
 
 		#endregion
@@ -281,7 +267,7 @@ namespace Infragistics.Win
 		private EmbeddableEditorOwnerBase owner;
 		private EmbeddableEditorBase editor;
 		private object ownerContext;
-		private bool includeEditElements, reserveSpaceForEditElements, drawOuterBorders, isToolTip, isHotTracking;
+		private bool includeEditElements, drawOuterBorders, isHotTracking;
 
 		public event EmbeddableMouseDownEventHandler MouseDown;
 
@@ -297,9 +283,7 @@ namespace Infragistics.Win
 			this.editor = editor;
 			this.ownerContext = ownerContext;
 			this.includeEditElements = includeEditElements;
-			this.reserveSpaceForEditElements = reserveSpaceForEditElements;
 			this.drawOuterBorders = drawOuterBorders;
-			this.isToolTip = isToolTip;
 			this.childElementsCollectionDirty = true;
 		}
 
@@ -307,9 +291,7 @@ namespace Infragistics.Win
 		public EmbeddableEditorBase Editor { get { return this.editor; } }
 		public object OwnerContext { get { return this.ownerContext; } }
 		public bool IncludeEditElements { get { return this.includeEditElements; } }
-		public bool ReserveSpaceForEditElements { get { return this.reserveSpaceForEditElements; } }
 		public bool DrawOuterBorders { get { return this.drawOuterBorders; } }
-		public bool IsToolTip { get { return this.isToolTip; } }
 		public bool IsHotTracking { get { return this.isHotTracking; } }
 
 		// Whether the whole value fits inside the element.

@@ -26,14 +26,9 @@ namespace Infragistics.Win
 	[AttributeUsage( AttributeTargets.Class )]
 	public sealed partial class ControlNameAttribute : Attribute
 	{
-		private string name;
-
 		public ControlNameAttribute( string name )
 		{
-			this.name = name;
 		}
-
-		public string Name { get { return this.name; } }
 	}
 
 	public partial class UltraControlDesigner : ControlDesigner

@@ -198,12 +198,6 @@ namespace Infragistics.Win
 			}
 		}
 
-		public int MaxDropDownItems
-		{
-			get { return this.maxDropDownItems; }
-			set { this.maxDropDownItems = value; }
-		}
-
 		protected override void OnSubObjectPropChanged( PropChangeInfo propChange )
 		{
 			this.NotifyPropChange( "ValueListItems", propChange );
@@ -226,11 +220,6 @@ namespace Infragistics.Win
 				if ( this.owner != null )
 					this.owner.OnSelectedItemChanged();
 			}
-		}
-
-		public ValueListItem SelectedItem
-		{
-			get { return this.selectedItemIndex >= 0 ? this.ValueListItems[this.selectedItemIndex] : null; }
 		}
 
 		public bool IsDroppedDown

@@ -322,24 +322,16 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 	public partial class NumberSection : EditSectionBase
 	{
 		private decimal maxValue;
-		private decimal minValue;
 
 		public NumberSection( int digits ) : base()
 		{
 			this.maxValue = (decimal)Math.Pow( 10, digits ) - 1;
-			this.minValue = 0;
 		}
 
 		public decimal MaxValue
 		{
 			get { return this.maxValue; }
 			set { this.maxValue = value; }
-		}
-
-		public decimal MinValue
-		{
-			get { return this.minValue; }
-			set { this.minValue = value; }
 		}
 
 		public override Orientation Orientation { get { return Orientation.RightToLeft; } }
@@ -424,7 +416,7 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 				return true;
 			}
 			decimal value = decimal.Parse( digits, CultureInfo.InvariantCulture );
-			return value <= this.maxValue && value >= this.minValue;
+			return value <= this.maxValue;
 		}
 
 		// Appends a digit at the right, shifting the others left; false when the section is full.
@@ -441,7 +433,6 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 		{
 			NumberSection section = new NumberSection( 0 );
 			section.maxValue = this.maxValue;
-			section.minValue = this.minValue;
 			this.CopyTo( section );
 			section.SetSections( newSections );
 			return section;
