@@ -66,6 +66,23 @@ namespace Infragistics.Tests
 		}
 
 		[Fact]
+		public void MaskedEditShowsATextSetBeforeItIsShownAndTakesTypingAfterIt()
+		{
+			using ( Form form = new Form() )
+			{
+				UltraMaskedEdit edit = new UltraMaskedEdit();
+				edit.EditAs = EditAsType.Integer;
+				edit.InputMask = "nnn";
+				edit.Text = "42";
+				Show( form, edit );
+				Assert.Equal( 42, edit.Value );
+
+				Type( edit, "7" );
+				Assert.Equal( 427, edit.Value );
+			}
+		}
+
+		[Fact]
 		public void TextEditorRaisesKeyPressAndKeepsTheTypedText()
 		{
 			using ( Form form = new Form() )

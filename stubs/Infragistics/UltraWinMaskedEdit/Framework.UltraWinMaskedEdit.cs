@@ -25,6 +25,7 @@ namespace Infragistics.Win
 		private Color selectedTextForeColor = SystemColors.HighlightText;
 		private KeyActionMappings keyActionMappings;
 		private bool insertMode = true;
+		private string pendingText;
 
 		private MaskedEditElementInfo EditInfoInEditMode
 		{
@@ -91,10 +92,14 @@ namespace Infragistics.Win
 			get { return this.EditInfo != null ? this.EditInfo.CurrentState : MaskedEditState.UnInitialized; }
 		}
 
-		// Loads the text into the mask as far as it fits; this is not a user edit.
+		// Loads the text into the mask as far as it fits; this is not a user edit. Before an edit
+		// element holds the mask, the text waits for the next one to enter edit mode.
 		public void SetText( string text )
 		{
-			MaskedEditElementInfo info = this.EditInfoInEditMode;
+			MaskedEditElementInfo info = this.EditInfo;
+			this.pendingText = info == null || info.Sections == null ? text : null;
+			if ( this.pendingText != null )
+				return;
 			EditorWithMask.MatchInput( info.Sections, text, info.PromptChar, info.PadChar );
 			info.CaretPosition = 0;
 			info.InvalidateText();

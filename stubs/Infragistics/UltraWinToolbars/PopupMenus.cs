@@ -463,5 +463,17 @@ namespace Infragistics.Win.UltraWinToolbars
 		}
 
 		protected override bool ShowWithoutActivation { get { return true; } }
+
+		// A popup tool window that a click does not activate, so the menu's form stays active.
+		protected override CreateParams CreateParams
+		{
+			get
+			{
+				CreateParams cp = base.CreateParams;
+				cp.Style |= unchecked( (int)0x80000000 );	// WS_POPUP
+				cp.ExStyle |= 0x08000000 | 0x00000080 | 0x00000008;	// WS_EX_NOACTIVATE, WS_EX_TOOLWINDOW, WS_EX_TOPMOST
+				return cp;
+			}
+		}
 	}
 }

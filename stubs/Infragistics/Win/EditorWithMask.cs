@@ -574,6 +574,7 @@ namespace Infragistics.Win
 				MaskedEditElementInfo info = this.EditInfo;
 				if ( info == null )
 					throw new InvalidOperationException( StringResources.GetString( "LE_InvalidOperationException_NotInEditMode" ) );
+				this.pendingText = null;
 				info.Value = value;
 			}
 		}
@@ -587,6 +588,8 @@ namespace Infragistics.Win
 			{
 				info.MaskInfo.ReloadFromOwner();
 				info.CaretPosition = 0;
+				if ( this.pendingText != null )
+					this.SetText( this.pendingText );
 			}
 			base.OnAfterEnterEditMode();
 		}
