@@ -572,9 +572,9 @@ namespace Infragistics.Win
 			set
 			{
 				MaskedEditElementInfo info = this.EditInfo;
+				this.pendingText = null;
 				if ( info == null )
 					throw new InvalidOperationException( StringResources.GetString( "LE_InvalidOperationException_NotInEditMode" ) );
-				this.pendingText = null;
 				info.Value = value;
 			}
 		}
