@@ -97,9 +97,12 @@ namespace Infragistics.Win
 		public void SetText( string text )
 		{
 			MaskedEditElementInfo info = this.EditInfo;
-			this.pendingText = info == null || info.Sections == null ? text : null;
-			if ( this.pendingText != null )
+			this.pendingText = null;
+			if ( info == null || info.Sections == null )
+			{
+				this.pendingText = text;
 				return;
+			}
 			EditorWithMask.MatchInput( info.Sections, text, info.PromptChar, info.PadChar );
 			info.CaretPosition = 0;
 			info.InvalidateText();
