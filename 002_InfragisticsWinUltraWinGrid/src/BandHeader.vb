@@ -102,6 +102,10 @@ Public NotInheritable Class BandHeader
 	End Function
 
 	Friend Overrides Sub SetExtent( ByVal newExtent As Integer, ByVal userAction As Boolean )
+		If Me.Column Is Nothing Then
+			Return
+		End If
+
 		' The first header's extent includes the row selector area, which is not part of the
 		' column width, so it is subtracted first; for example, 200 with a 16-wide selector
 		' sets a width of 184.
