@@ -214,7 +214,7 @@ Public Class BandHeadersUIElement
 
             If isColumn Then
                 headerRect.Y = Me.Rect.Top + prhw + Me.Band.GroupHeaderHeight
-                headerRect.Height = Me.Rect.Height - (prhw - Me.Band.GroupHeaderHeight)
+                headerRect.Height = Me.Rect.Height - (prhw + Me.Band.GroupHeaderHeight)
             End If
 
             headerRect.X = vh.Header.GetOrigin(scrollRegion, True)
