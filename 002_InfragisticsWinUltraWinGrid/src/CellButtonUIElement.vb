@@ -78,9 +78,9 @@ Public Class CellButtonUIElement
         ' appearance decides the image used below.
         Me.InitAppearance(appearance, requestedProps)
 
-        ' The whole button rectangle, borders included, is the starting area. The edit button
-        ' instead starts from the area inside its borders.
-        Dim clipRect As Rectangle = Me.Rect
+        ' The area inside the button borders is the starting area, the same as for the edit
+        ' button.
+        Dim clipRect As Rectangle = Me.RectInsideBorders
 
 
         Dim remainingRect As Rectangle = clipRect
