@@ -19,6 +19,11 @@ Public Class CellUIElement
     Private toolTipShown As Boolean = False
 
     ''' <summary>
+    ''' Font created for the text tooltip shown by this element; released in OnMouseLeave.
+    ''' </summary>
+    Private toolTipFont As Font = Nothing
+
+    ''' <summary>
     ''' Holds the sum of the layout's and the column's child-element cache versions as seen by
     ''' the last PositionChildElements. VerifiedCellChildElementsCacheVersion exposes it.
     ''' </summary>
@@ -814,6 +819,7 @@ Public Class CellUIElement
         ' dispose of the created font and graphics objects
         '
         g.Dispose()
+        format.Dispose()
 
         ' Only the font created here is disposed. The graphics object was disposed just above.
         If Not ownedFont Is Nothing Then
@@ -1020,9 +1026,7 @@ Public Class CellUIElement
 
                         Me.toolTipShown = True
 
-                        If Not createdFont Is Nothing Then
-                            createdFont.Dispose()
-                        End If
+                        Me.toolTipFont = createdFont
                     End If
 
                 End If
@@ -1061,6 +1065,14 @@ Public Class CellUIElement
 
             If Not gridToolTip Is Nothing Then
                 gridToolTip.Hide()
+            End If
+
+            If Not Me.toolTipFont Is Nothing Then
+                If Not gridToolTip Is Nothing AndAlso gridToolTip.Font Is Me.toolTipFont Then
+                    gridToolTip.Font = grid.Font
+                End If
+                Me.toolTipFont.Dispose()
+                Me.toolTipFont = Nothing
             End If
         End If
 
