@@ -109,7 +109,9 @@ Public Class ColumnUITypeEditor
 						' instance itself is passed in. An exception thrown while building or
 						' showing the dialog is caught here, so the editor still returns
 						' normally.
-						windowsFormsEditorService.ShowDialog(New ColumnsCollectionDialog(TryCast(value, ColumnsCollection)))
+						Using dialog As New ColumnsCollectionDialog(TryCast(value, ColumnsCollection))
+							windowsFormsEditorService.ShowDialog(dialog)
+						End Using
 					Catch
 					End Try
 				End If
