@@ -281,10 +281,10 @@ Friend Class DropTarget
 
     Friend Property DropLocation() As DropPosition
         Get
-            Return Me._dropLocationValue
+            Return Me._dropLocation
         End Get
         Set(ByVal Value As DropPosition)
-            Me._dropLocationValue = Value
+            Me._dropLocation = Value
         End Set
     End Property
 
@@ -775,9 +775,8 @@ Friend Class GroupMoveDragStrategy
                     ' the group at this location
                     gp.VisiblePos = CShort(Me.aoi(group1, groups))
 
-                    group.aya(gp)
-
                     If Not group Is Nothing Then
+                        group.aya(gp)
                         tempColl.Add(group)
                     End If
                     group = Nothing
