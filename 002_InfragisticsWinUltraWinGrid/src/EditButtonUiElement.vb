@@ -88,7 +88,7 @@ Public Class EditButtonUIElement
         If Not buttonImage Is Nothing Then
             ' The image is confined to the area inside the button's borders.
             Dim imageRect As Rectangle = Me.RectInsideBorders
-            Dim adjustedImageRect As Rectangle = imageRect
+            Dim adjustedImageRect As Rectangle = New Rectangle(imageRect.Location, buttonImage.Size)
 
 
             ' Use image size if appropriate
@@ -100,7 +100,7 @@ Public Class EditButtonUIElement
 
             ' Shrinking happens only when the image is wider or taller than the area. A
             ' smaller image is never enlarged.
-            If adjustedImageSize.Width > adjustedImageRect.Width OrElse adjustedImageSize.Height > adjustedImageRect.Height Then
+            If adjustedImageSize.Width > imageRect.Width OrElse adjustedImageSize.Height > imageRect.Height Then
                 Dim isize As Double = CType(imageRect.Width, Double) / CType(adjustedImageSize.Width, Double)
                 Dim jsize As Double = CType(imageRect.Height, Double) / CType(adjustedImageSize.Height, Double)
                 ' Taking the smaller of the two ratios keeps the aspect ratio. For example, a
