@@ -1105,7 +1105,7 @@ Public NotInheritable Class GroupByBox
             Not appData.HasPropertyBeenSet(AppearancePropFlags.ForeColor) Then
             ' Each default below applies only when the caller requested that property and
             ' neither the local appearance nor the caller has already set it.
-            appData.ForeColor = SystemColors.Control
+            appData.ForeColor = SystemColors.ControlText
         End If
 
         ' Initialize the default border color to system if not set.
@@ -1197,6 +1197,12 @@ Public NotInheritable Class GroupByBox
             RemoveHandler Me._bandLabelAppHolder.SubObjectPropChanged, MyBase.SubObjectPropChangeHandler
             Me._bandLabelAppHolder.Reset()
             Me._bandLabelAppHolder = Nothing
+        End If
+
+        If Me._promptAppHolder IsNot Nothing Then
+            RemoveHandler Me._promptAppHolder.SubObjectPropChanged, MyBase.SubObjectPropChangeHandler
+            Me._promptAppHolder.Reset()
+            Me._promptAppHolder = Nothing
         End If
 
         MyBase.OnDispose()
