@@ -496,6 +496,7 @@ End Class
                            ' image's right edge.
                            Case HAlign.Default, HAlign.Left
 
+                               allocRect.Width -= imageRect.Right + 2 - allocRect.X
                                allocRect.X = imageRect.Right + 2
                                                              
                            ' With right alignment, the image sits at the right edge and the text
