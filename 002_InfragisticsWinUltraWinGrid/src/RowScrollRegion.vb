@@ -426,10 +426,9 @@ Public NotInheritable Class RowScrollRegion
 
         Try
             Me.ProcessScrollDefault(Me.ScrollBarInfo, ScrollEventType.Last)
-        Catch
+        Finally
+            Me.scrollQuietly = wasQuiet
         End Try
-
-        Me.scrollQuietly = wasQuiet
     End Sub
 
     Friend Sub RefreshVisibleRows()
@@ -2425,7 +2424,7 @@ Public NotInheritable Class RowScrollRegion
             For o As Int32 = Me.m_visibleRows.Count - 1 To 0 Step -1
                 Dim bottomRow As VisibleRow = Me.m_visibleRows(o)
 
-                If bottomRow.Bottom <= regionRect.Bottom Then
+                If Me.Origin + bottomRow.Bottom <= regionRect.Bottom Then
                     If Not Me.AreRowsCompatible(item.GetOwningRow(), bottomRow.Row) OrElse bottomRow.Row.HiddenResolved Then
                         Exit For
                     End If
