@@ -370,6 +370,8 @@ Public MustInherit Class ScrollRegionBase
 					Throw New ArgumentException(Infragistics.Shared.E.cek("LE_ArgumentException_258"))
 				End If
 				Me._hidden = Value
+
+				MyBase.NotifyPropChange(PropertyIds.Hidden, Nothing)
 			End If
 		End Set
 	End Property
