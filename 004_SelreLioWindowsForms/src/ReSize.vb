@@ -401,7 +401,7 @@ Imports System.ComponentModel.Design
 
 #Region "Public Methods"
   ''' <summary>
-  ''' Centres the host form within its MDI parent or within the primary screen's working area.
+  ''' Centres the host form within its MDI parent or within the working area of the form's screen.
   ''' </summary>
   <CategoryAttribute("Form Centering"), BrowsableAttribute(True), DescriptionAttribute("Calling this method caused the parent form of ReSize to be centered in its container.")> _
       Public Sub CenterForm()
@@ -426,14 +426,13 @@ Imports System.ComponentModel.Design
               Dim CurrentScreen As Screen
               Dim MyWorkingArea As Drawing.Rectangle
               'otherwise
-              CurrentScreen = Screen.PrimaryScreen
-              Screen.FromControl(MyForm)
-              ' Other forms are centred against the primary screen's working-area size, measured
-              ' from 0,0; for example, a 1920x1040 area and an 800x600 form give X = 960 - 400 =
-              ' 560 and Y = 520 - 300 = 220.
+              CurrentScreen = Screen.FromControl(MyForm)
+              ' Other forms are centred against the working area of the screen they are on,
+              ' offset by its top-left corner; for example, a 1920x1040 area at 0,0 and an
+              ' 800x600 form give X = 960 - 400 = 560 and Y = 520 - 300 = 220.
               MyWorkingArea = CurrentScreen.WorkingArea
-              newFormLocation.Y = CType(((MyWorkingArea.Height / 2) - (MyForm.Height / 2)), Integer)
-              newFormLocation.X = CType(((MyWorkingArea.Width / 2) - (MyForm.Width) / 2), Integer)
+              newFormLocation.Y = MyWorkingArea.Top + CType(((MyWorkingArea.Height / 2) - (MyForm.Height / 2)), Integer)
+              newFormLocation.X = MyWorkingArea.Left + CType(((MyWorkingArea.Width / 2) - (MyForm.Width) / 2), Integer)
           End If
 
           ' The whole location is set in one assignment.
@@ -616,6 +615,7 @@ Imports System.ComponentModel.Design
           Private m_iNewLeft As Integer
           Private m_sNewFontSize As Single
           Private m_bIgnoreControl As Boolean
+          Private m_CreatedFont As Font
 #End Region
 #Region "Subs"
           ''' <summary>
@@ -674,7 +674,10 @@ Imports System.ComponentModel.Design
                   CControl.Left = m_iNewLeft
                   ' The font keeps its family and style; this constructor takes the size in
                   ' points, matching the SizeInPoints used for the baseline.
-                  CControl.Font = New Font(CControl.Font.FontFamily, m_sNewFontSize, CControl.Font.Style)
+                  Dim oldFont As Font = m_CreatedFont
+                  m_CreatedFont = New Font(CControl.Font.FontFamily, m_sNewFontSize, CControl.Font.Style)
+                  CControl.Font = m_CreatedFont
+                  If Not oldFont Is Nothing Then oldFont.Dispose()
 
 
               End If
