@@ -36,6 +36,7 @@ Public Class ReSizeAboutUITypeEditor
         Dim theAboutBox As frmAbout
         theAboutBox = New frmAbout()
         theAboutBox.ShowDialog()
+        theAboutBox.Dispose()
         ' The base implementation returns the value it was given, so editing never changes
         ' About.
         Return MyBase.EditValue(context, provider, value)
