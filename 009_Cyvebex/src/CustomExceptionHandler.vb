@@ -39,9 +39,9 @@ Public Class CustomExceptionHandler
                 ' A key "ABCD1234EFGH5678" becomes "ABCD 1234 EFGH 5678", and Mid gives empty
                 ' strings past the key's end.
                 email = email & "License Key: " & Mid(licenseKey, 1, 4) & " " & Mid(licenseKey, 5, 4) & " " & Mid(licenseKey, 9, 4) & " " & Mid(licenseKey, 13, 4) & "%0D%0A"
-                email = email & ErrorTxt
+                email = email & Uri.EscapeDataString(ErrorTxt)
                 Dim mail As String
-                mail = "mailto:support@helpdesk.example?subject=" & subject & "&body=" & email
+                mail = "mailto:support@helpdesk.example?subject=" & Uri.EscapeDataString(subject) & "&body=" & email
                 ' Caps the link at 2000 characters, and shorter links pass unchanged.
                 mail = Mid(mail, 1, 2000)
 
