@@ -1069,7 +1069,7 @@ Public Class FormEdit
             If .ActiveCell.IsInEditMode = False Then
                e.Handled = True
                .PerformAction(UltraGridAction.EnterEditMode, False, False)
-               SendKeys.Send(e.KeyChar)
+               SendKeys.Send(Regex.Replace(e.KeyChar.ToString(), "[+^%~(){}\[\]]", "{$0}"))
             End If
          End With
       Catch
