@@ -55,7 +55,9 @@ Public Class FormBackup
             ' does not wait, so the form closes while the batch runs.
             System.Diagnostics.Process.Start("backup_a.bat", uosDrive.Value + "NBBACKUP.ZIP")
 
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("The backup could not be started: " & ex.Message, "Backup", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         Me.Close()
