@@ -358,7 +358,7 @@ Public Class FormLink
             With MainForms.FormMain
                 ' Each food can enter the table once, at the best score it reaches. Pass 1 runs
                 ' first, so a food that matched the whole phrase is never added again at 2 or 3.
-                For Temp1 = 1 To .dvFood.Count - 1
+                For Temp1 = 0 To .dvFood.Count - 1
                     'Pass 1 - exact match - search Food_Descr for Exact Match (Score=1)
                     'add row to table dtFoodSearch
                     If InStr(.dvFood(Temp1)("Food"), strSearchCriteria, CompareMethod.Text) <> 0 Then
