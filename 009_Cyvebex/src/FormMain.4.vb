@@ -451,6 +451,7 @@ Partial Public Class FormMain
             Call PrintString("*Percent Daily Values are based on a 2,000 calorie diet. Your daily values may be higher or lower depending on your calorie needs.", mFacts, Brushes.Black, yOpen, minRight, gr.MeasureString(" ", mFacts).Height, gr)
             Call PrintString("**Nutrient information is not available for all ingredients. Amount is based on available nutrient data.", mFacts, Brushes.Black, yOpen, minRight, gr.MeasureString(" ", mFacts).Height, gr)
 
+            gr.Dispose()
             gr = Nothing
         End If
     End Sub
