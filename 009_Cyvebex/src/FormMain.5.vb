@@ -23,6 +23,7 @@ Partial Public Class FormMain
     Private Sub mDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles mDoc.PrintPage
         Dim i As Integer, y As Double, leftMargin As Double, rightMargin As Double, topMargin As Double
         Dim bottomMargin As Double, cPen As Pen, f As New Font("Arial", 10), linePrinted As Boolean
+        Dim titleFont As New Font("Arial", 24, FontStyle.Bold), headFont As New Font("Arial", 16, FontStyle.Bold)
 
         ' setup some basic font information
         e.Graphics.PageUnit = GraphicsUnit.Point
@@ -76,26 +77,26 @@ Partial Public Class FormMain
 
             ' Print the title centred at the top of the page in 24 point bold Gray,
             ' or at the left margin if a centred title would overlap the date
-            If (leftMargin + rightMargin - .MeasureString("Recipe CyveBex", New Font("Arial", 24, FontStyle.Bold)).Width) / 2 + .MeasureString("Recipe CyveBex", New Font("Arial", 24, FontStyle.Bold)).Width > rightMargin - .MeasureString(Today, f).Width Then
+            If (leftMargin + rightMargin - .MeasureString("Recipe CyveBex", titleFont).Width) / 2 + .MeasureString("Recipe CyveBex", titleFont).Width > rightMargin - .MeasureString(Today, f).Width Then
                 ' The centred x is (left + right - width) / 2. With left 72, right 540 and a width
                 ' of 250 that gives 181, so the title ends at 431; if that passes the left edge of
                 ' the date, the title starts at leftMargin instead.
                 y = topMargin
-                If linePrinted Then .DrawString("Recipe CyveBex", New Font("Arial", 24, FontStyle.Bold), Brushes.Gray, leftMargin, y)
+                If linePrinted Then .DrawString("Recipe CyveBex", titleFont, Brushes.Gray, leftMargin, y)
                 ' y moves down by one 24 point line height, the same in both branches.
-                y += .MeasureString(" ", New Font("Arial", 24, FontStyle.Bold)).Height
+                y += .MeasureString(" ", titleFont).Height
             Else
                 y = topMargin
-                If linePrinted Then .DrawString("Recipe CyveBex", New Font("Arial", 24, FontStyle.Bold), Brushes.Gray, ((leftMargin + rightMargin - .MeasureString("Recipe CyveBex", New Font("Arial", 24, FontStyle.Bold)).Width) / 2), y)
-                y += .MeasureString(" ", New Font("Arial", 24, FontStyle.Bold)).Height
+                If linePrinted Then .DrawString("Recipe CyveBex", titleFont, Brushes.Gray, ((leftMargin + rightMargin - .MeasureString("Recipe CyveBex", titleFont).Width) / 2), y)
+                y += .MeasureString(" ", titleFont).Height
             End If
 
             ' Print the recipe type, name, comment and, if any, attachment file name
             For i = 0 To PrintPageTitle.GetUpperBound(0)
                 ' These heading lines repeat on every page, so they take space from the rows each
                 ' page can hold.
-                If linePrinted Then .DrawString(PrintPageTitle(i), New Font("Arial", 16, FontStyle.Bold), Brushes.Black, leftMargin, y)
-                y += .MeasureString(" ", New Font("Arial", 16, FontStyle.Bold)).Height
+                If linePrinted Then .DrawString(PrintPageTitle(i), headFont, Brushes.Black, leftMargin, y)
+                y += .MeasureString(" ", headFont).Height
             Next
 
 
@@ -152,6 +153,10 @@ Partial Public Class FormMain
             e.Cancel = Not linePrinted
 
         End With
+        cPen.Dispose()
+        f.Dispose()
+        titleFont.Dispose()
+        headFont.Dispose()
     End Sub
 
     'this Private function is called to search for recipes, comments, ingredients, preparations for the
