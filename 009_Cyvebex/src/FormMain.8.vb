@@ -129,7 +129,11 @@ Partial Public Class FormMain
             Case "SearchNext"
                 ' Searching resumes at the visible position after the active row; for example,
                 ' with the active row at visible index 4 the search starts at 5.
-                Call SearchRecipe(Me.gridRecipe.ActiveRow.VisibleIndex + 1)
+                If Me.gridRecipe.ActiveRow Is Nothing Then
+                    Call SearchRecipe(0)
+                Else
+                    Call SearchRecipe(Me.gridRecipe.ActiveRow.VisibleIndex + 1)
+                End If
             Case "Units"
                 Call RecipeFormUnitShow()
             Case "NutritionDetails"

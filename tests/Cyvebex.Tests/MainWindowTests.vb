@@ -376,6 +376,14 @@ Public Class MainWindowTests
         ClickNode(Node("CuisineAmerican"))
         ProgramFolder.Click(main.utmRecipe, "Search Next")
         Assert.Equal("Apple Crisp", ActiveRecipe())
+
+        ' With no active row both start from the top.
+        main.gridRecipe.ActiveRow = Nothing
+        ProgramFolder.Click(main.utmRecipe, "Search Next")
+        Assert.Equal("Apple Crisp", ActiveRecipe())
+        main.gridRecipe.ActiveRow = Nothing
+        ProgramFolder.Click(main.utmMainMenu, "SearchNext")
+        Assert.Equal("Apple Crisp", ActiveRecipe())
     End Sub
 
     <Fact>
