@@ -144,18 +144,11 @@ Public Class FormNutrDetails
             foundRows = .dvIngredientFood.FindRows(Recipe_Code)
 
             If foundRows.GetUpperBound(0) <> -1 Then
-                ' For each position, the inner loop searches for the row whose Ingred_Num equals
-                ' position + 1, so ingredients are added in number order whatever order FindRows
-                ' returned.
+                ' foundRows is sorted by Ingred_Num first, so ingredients are added in number
+                ' order whatever order FindRows returned, even when the numbers have gaps.
+                System.Array.Sort(foundRows, New IngredNumComparer)
                 For ingredX = 0 To foundRows.GetUpperBound(0)
-                    For rowX = 0 To foundRows.GetUpperBound(0)
-                        If foundRows(rowX)("Ingred_Num") = ingredX + 1 Then Exit For
-                    Next
-                    ' When no row carries the wanted number, the inner For ends one past the upper
-                    ' bound. For example, it ends at 3 for three rows numbered 1, 2 and 4 when
-                    ' looking for 3. The index is then pulled back to the last element of
-                    ' foundRows.
-                    If rowX > foundRows.GetUpperBound(0) Then rowX = foundRows.GetUpperBound(0)
+                    rowX = ingredX
                     rowFoodDescr = dtDetailsIngredient.NewRow
                     rowFoodDescr("Ingred_Num") = foundRows(rowX)("Ingred_Num")
                     rowFoodDescr("Food_Descr") = foundRows(rowX)("Food_Descr")
@@ -234,6 +227,13 @@ Public Class FormNutrDetails
         End With
 
     End Sub
+
+    Friend Class IngredNumComparer
+        Implements System.Collections.IComparer
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+            Return CInt(CType(x, System.Data.DataRowView)("Ingred_Num")).CompareTo(CInt(CType(y, System.Data.DataRowView)("Ingred_Num")))
+        End Function
+    End Class
 
     Private Sub PanelDetailsIngredients_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelDetailsIngredients.Enter
         ' Note 2 is cleared because the ** marker appears only in the Daily Values grid.
