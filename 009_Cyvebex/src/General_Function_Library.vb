@@ -147,8 +147,8 @@ Module General_Function_Library
     Public Function EscapeCharAdd(ByVal aString As String) As String
         Dim newString As String
 
-        ' Every apostrophe is replaced by a backslash, so "O'Brien" becomes "O\Brien".
-        newString = aString.Replace("'", "\")
+        ' Every apostrophe is preceded by a backslash, so "O'Brien" becomes "O\'Brien".
+        newString = aString.Replace("'", "\'")
 
         Return newString
     End Function
