@@ -406,7 +406,7 @@ namespace Infragistics.Win.UltraWinStatusBar
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.leftMargin ^ ( this.topMargin << 8 ) ^ ( this.rightMargin << 16 ) ^ ( this.bottomMargin << 24 );
         }
 
 		#endregion Public Methods
@@ -820,8 +820,8 @@ namespace Infragistics.Win.UltraWinStatusBar
 				MarqueeStyle ms = this.MarqueeStyle;
 
 				// Typing shows only the prefix built up by AnimateMarquee. When the panel text no
-				// longer matches the text remembered in Start, this getter empties currentText, so
-				// typing begins again from nothing.
+				// longer matches the remembered text, this getter empties currentText and remembers
+				// the new text, so typing begins again from nothing.
 				if ( ms == Infragistics.Win.UltraWinStatusBar.MarqueeStyle.Typing )
 				{
 					if ( !this.IsActive )
@@ -829,7 +829,10 @@ namespace Infragistics.Win.UltraWinStatusBar
 
 					// only change the current text if the string has been changed
 					if ( this.lastPanelText != this.parentPanel.Text )
+					{
 						this.currentText = string.Empty;
+						this.lastPanelText = this.parentPanel.Text;
+					}
 
 					return this.currentText;
 				}
