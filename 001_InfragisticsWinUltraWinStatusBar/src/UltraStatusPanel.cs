@@ -266,8 +266,8 @@ namespace Infragistics.Win.UltraWinStatusBar
 
 		internal void AttachControl()
 		{
-			if (Style == PanelStyle.ControlContainer && this.UltraStatusBar != null)
-				this.UltraStatusBar.RemoveControl(control, this.UltraStatusBar);
+			if (Style == PanelStyle.ControlContainer && control != null && this.UltraStatusBar != null)
+				this.UltraStatusBar.Controls.Add(control);
 		}
 
 		#endregion //AttachControl
@@ -932,6 +932,8 @@ namespace Infragistics.Win.UltraWinStatusBar
 			}
 			catch
 			{ }
+
+			dlg.Dispose();
 
 			owner.FireEvent(StatusBarEventIds.AfterDisplayCharacterPositionDialog, new PanelEventArgs(this));
 			return true;
