@@ -60,6 +60,9 @@ namespace Infragistics.Win.UltraWinDock.Design
 			// always accepted, even though it is in the manager's list.
 			DockableControlPane pane = context.Instance as DockableControlPane;
 
+			if ( null == pane )
+				return false;
+
 			// Make it valid if the control is the current control set
 			// 
 			if ( pane.Control == value )
