@@ -262,7 +262,7 @@ namespace Infragistics.Win.UltraWinDock.Design
 			FillCombo(this.comboChildPaneStyle, (System.Enum)ChildPaneStyle.VerticalSplit);
 
 			// Setting Sorted to true reorders the items alphabetically by their displayed text,
-			// then the previously stored index is applied again.
+			// then the previously selected item is selected again.
 			DescendSortCombo(this.comboChildPaneStyle);
 			DescendSortCombo(this.comboDockedLocation);
 
@@ -361,9 +361,9 @@ namespace Infragistics.Win.UltraWinDock.Design
 
 		private void DescendSortCombo(ComboBox combo)
 		{
-			int selectedIndex = combo.SelectedIndex;										
+			object selectedItem = combo.SelectedItem;
 			combo.Sorted = true;														
-			combo.SelectedIndex = selectedIndex;
+			combo.SelectedItem = selectedItem;
 		}
 
 		/// <summary>
