@@ -854,6 +854,7 @@ namespace Infragistics.Win.UltraWinDock.Design
 			if ( this.DockManager == null || this.DockManager.IsUnhooking || this.DockManager.IsDisposing )
 			{
 				this.designerVerbDockControls.Enabled = false;
+				return;
 			}
 
 			ISelectionService selectionService = this.GetService( typeof( ISelectionService ) ) as ISelectionService;
@@ -1362,8 +1363,8 @@ namespace Infragistics.Win.UltraWinDock.Design
 			if (this.Inherited)
 				return;
 
-			LoadSaveDialog dlg = new LoadSaveDialog ( this.DockManager );
-			this.ShowForm( dlg );
+			using ( LoadSaveDialog dlg = new LoadSaveDialog ( this.DockManager ) )
+				this.ShowForm( dlg );
 		}
 
 		private void OnDesignerVerbShowAll(object sender, EventArgs e)
@@ -1450,6 +1451,7 @@ namespace Infragistics.Win.UltraWinDock.Design
 					this.TransactionMgr.TryCommitTransaction( TransactionKind.VerbDockControls );
 				else
 					this.TransactionMgr.TryCancelTransaction( TransactionKind.VerbDockControls );
+				dlg.Dispose();
 			}
 
 			// reselect the components
@@ -1470,15 +1472,16 @@ namespace Infragistics.Win.UltraWinDock.Design
         /// </summary>
         private void OnDesignerVerbQuickHelp( bool onlyIfCurrentUserSpecifies )
         {
-            QuickHelpForm dlg = new QuickHelpForm();
-
             bool showDlg = this.ShouldShowDialog;
             if ( onlyIfCurrentUserSpecifies && !showDlg )
                 return;
 
-            dlg.ShowDialogOnNextCreate = showDlg;
-            this.ShowForm( dlg );
-            this.ShouldShowDialog = dlg.ShowDialogOnNextCreate;
+            using ( QuickHelpForm dlg = new QuickHelpForm() )
+            {
+                dlg.ShowDialogOnNextCreate = showDlg;
+                this.ShowForm( dlg );
+                this.ShouldShowDialog = dlg.ShowDialogOnNextCreate;
+            }
         }
 
         /// <summary>
