@@ -94,7 +94,7 @@ namespace Infragistics.Win.UltraWinDock
             // The drag may have ended before the queued call runs, so the state is checked again
             // before capture is taken.
             if (this.IsInDrag)
-                this.ControlUIElement.CaptureMouseForElement(this.ControlUIElement);
+                this.TryCaptureMouse();
 
         }
 
