@@ -487,6 +487,7 @@ namespace Infragistics.Win.UltraWinDock
 				// When the text is fully drawn and ToolTipTab is empty, that empty or null text is
 				// passed on.
 				DockablePaneBase pane = this.PaneFromTab(tab);
+				if (pane == null)	return;
 				string text = pane.ToolTipTab;
 				if ( null == text || 0 == text.Length )
 				{
