@@ -1027,7 +1027,8 @@ namespace Infragistics.Win.UltraWinDock
 					if ( dockableWindow != null )
 						dockableWindow.Visible = this.IsVisible;
 
-					this.Pinned = true;
+					if ( this.Closed )
+						this.Pinned = true;
 					break;
 				case PropertyIds.Pinned:
 					if ( this.Pinned == false && this.Closed == true )
