@@ -793,11 +793,14 @@ namespace Infragistics.Win.UltraWinDock
 		}
 
 		/// <summary>
-		/// Removes the key hook only if DesignModeHook attached it, and clears the flag so a later
-		/// attach can hook again.
+		/// Removes the pane's property change handler, then removes the key hook only if
+		/// DesignModeHook attached it, and clears the flag so a later attach can hook again.
 		/// </summary>
 		private void Unhook()
 		{
+			if (null != this.dockAreaPane && null != this.subObjectPropChangeHandler)
+				((SubObjectBase)this.dockAreaPane).SubObjectPropChanged -= this.subObjectPropChangeHandler;
+
 			if (this.isDesignMode == false)
 				return;
 
