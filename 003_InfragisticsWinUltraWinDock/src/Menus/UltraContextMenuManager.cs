@@ -880,7 +880,7 @@ namespace Infragistics.Win.UltraWinDock.Menus
 				}
 
 				// validate input range
-				if (this.imageSize.Width < 0 || this.imageSize.Height < 0)
+				if (value.Width < 0 || value.Height < 0)
 				{
 					throw new ArgumentOutOfRangeException( /* NOLOC >>*/ResourceStrings.GetString("LE_V2_Exception_32")/* NOLOC <<*/, /* NOLOC >>*/ResourceStrings.GetString("LE_V2_Exception_33")/* NOLOC <<*/ );
 				}
@@ -2104,7 +2104,8 @@ namespace Infragistics.Win.UltraWinDock.Menus
 				        if ( this.owner.dirtyMenuItemSize )
 				        {
 				            this.owner.dirtyMenuItemSize = false;
-				            this.owner.CollapseSeparators( );
+				            this.owner.CollapseSeparators( false, this.MenuItems );
+				            this.owner.CollapseSeparators( true, this.MenuItems );
 				        }
 				        else
 				        {
