@@ -411,9 +411,15 @@ namespace Infragistics.Win.UltraWinDock
 					continue;
 
 				if ( vertical )
+				{
 					workRect.X += paneRect.Width;
+					workRect.Width -= paneRect.Width;
+				}
 				else
+				{
 					workRect.Y += paneRect.Height;
+					workRect.Height -= paneRect.Height;
+				}
 			}
 		}
 	
