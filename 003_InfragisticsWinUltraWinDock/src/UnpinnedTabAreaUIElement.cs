@@ -99,7 +99,7 @@ namespace Infragistics.Win.UltraWinDock
 			// Content starts level with the manager's inner bounds along the strip and gets
 			// shorter by the same amount. For example, inner.Top 30 with control Top 0 moves a
 			// vertical strip's groups down 30 pixels and reduces the usable height by 30.
-			Rectangle inner = this.Manager.InnerUnpinnedTabAreaBounds;
+			Rectangle inner = null != this.Manager ? this.Manager.InnerUnpinnedTabAreaBounds : this.Control.Bounds;
 
 			Point pt;
 			if ( verticalTabs )
