@@ -242,10 +242,10 @@ namespace Infragistics.Win.UltraWinToolbars
                 // Don't draw this back color if that other area won't be painted
                 if (this.MenuAgent.ShowImages || this.MenuAgent.ShowAddRemoveCheckColumn)
                 {
-                    // Only BackColor is requested, and InitAppearance is passed false for the
+                    // BackColor and Image are requested, and InitAppearance is passed false for the
                     // active flag.
                     AppearanceData appearance = new AppearanceData();
-                    AppearancePropFlags flags = AppearancePropFlags.BackColor;
+                    AppearancePropFlags flags = AppearancePropFlags.BackColor | AppearancePropFlags.Image;
                     this.MenuItem.InitAppearance(ref appearance, ref flags, false);
 
                     // If the item has an image, then we need to
