@@ -577,21 +577,17 @@ namespace Infragistics.Win.UltraWinToolbars
 
 					if ( this.toolbarsDockArea.IsVertical )
 					{
-						// When the row already reaches the far edge, the method returns at once,
-						// so later rows and the empty placeholder are not laid out in this pass.
-						if ( toolbarRect.Bottom <= location.Y )
-							return;
-
-						amount.Height = toolbarRect.Bottom - location.Y;
+						// When the row already reaches the far edge, no shift is applied and
+						// layout continues with the next row.
+						if ( toolbarRect.Bottom > location.Y )
+							amount.Height = toolbarRect.Bottom - location.Y;
 					}
 					else
 					{
-						if ( toolbarRect.Right <= location.X )
-							return;
-
 						// The shift is the space left after the last tool: an area ending at 300
 						// with location.X at 240 moves every collected element 60 to the right.
-						amount.Width = toolbarRect.Right - location.X;
+						if ( toolbarRect.Right > location.X )
+							amount.Width = toolbarRect.Right - location.X;
 					}
 
 					foreach( UIElement element in rightAlignedChildElements )
