@@ -149,9 +149,9 @@ namespace Infragistics.Win.UltraWinTree
 		/// <param name="index">The index of the image to remove</param>
 		public void RemoveAt(int index)
 		{
-            // Looks up the item at the index and passes it to Remove, which removes it and raises
-            // the notification.
-            this.Remove(this[index]);
+            // Removes the item at the index and raises the same notification as Remove.
+            this.List.RemoveAt(index);
+            this.NotifyPropChange( PropertyIds.LeftImages, null );
         }
 
 		void IList.Insert(int index, object value)
