@@ -35,6 +35,8 @@ namespace Infragistics.Win.UltraWinTree
 
             // Instead of creating an instance of itemType, this asks the user for an image file.
             OpenFileDialog dlg = new OpenFileDialog();
+            try
+            {
             dlg.InitialDirectory = "c:\\";
             // Three filter entries are offered: all supported images, raster images, and
             // metafiles. FilterIndex is one-based, so the first entry is selected.
@@ -55,6 +57,11 @@ namespace Infragistics.Win.UltraWinTree
                 }
             }
             return img;
+            }
+            finally
+            {
+                dlg.Dispose();
+            }
         }
     }
 }
