@@ -208,6 +208,7 @@ namespace Infragistics.Win.UltraWinTree
 			if ( this.ShouldSerializeSortComparer() ) return true;
 			if ( this.ShouldSerializeTag() ) return true;
 			if ( this.ShouldSerializeTipStyleNode() ) return true;
+			if ( this.ShouldSerializeDrawImageBackground() ) return true;
 
 			return false;
 		}
@@ -456,7 +457,7 @@ namespace Infragistics.Win.UltraWinTree
 					if ( source.appearanceHolders[i] != null )
 					{
 						this.appearanceHolders[i] = source.appearanceHolders[i].Clone();
-						source.appearanceHolders[i].Appearance.SubObjectPropChanged += source.SubObjectPropChangeHandler;
+						this.appearanceHolders[i].SubObjectPropChanged += this.SubObjectPropChangeHandler;
 					}
 					else
 						this.appearanceHolders[i] = null;
@@ -894,6 +895,7 @@ namespace Infragistics.Win.UltraWinTree
 		public void ResetSelectionType()
 		{
 			this.selectType = SelectType.Default;
+			this.selectionStrategy = null;
 		}
 
 
