@@ -3,7 +3,8 @@
  * tree changes it only through the internal add, remove and insert methods. Clear deselects each
  * node rather than removing it from the list directly. SortSelectedNodes rebuilds the list in the
  * order the nodes appear in their nodes collection: it walks that collection, keeps the nodes
- * whose Selected flag is set, clears the list, re-adds them in that order, and then marks the
+ * whose Selected flag is set, appends the selected nodes under other parents in their current
+ * order, clears the list, re-adds them in that order, and then marks the
  * tree's UI for relayout.
  */
 using System.Windows.Forms;
@@ -173,6 +174,16 @@ namespace Infragistics.Win.UltraWinTree
                 //
                 if (node.Selected)
                     newList.AddNode(node);
+            }
+
+            // Selected nodes under other parents are kept, after the scanned ones, in their
+            // current relative order.
+            //
+            NodeEnumerator enumOthers = this.GetEnumerator();
+            while (enumOthers.MoveNext())
+            {
+                if (enumOthers.Current.Parent != this[0].Parent)
+                    newList.AddNode(enumOthers.Current);
             }
 
             // Clear all the nodes since we know we have
