@@ -1639,28 +1639,28 @@ namespace Infragistics.Win.UltraWinTree
 			// distance past the edge picks the value: more than 100 pixels gives 40, 30 pixels
 			// gives 200 and 5 pixels gives 500, so the value shrinks as the pointer moves farther
 			// away.
-			if ( mousePos.Y >= this.Top && mousePos.Y <= this.Bottom )
+			if ( mousePos.Y >= this.ClientRectangle.Top && mousePos.Y <= this.ClientRectangle.Bottom )
 			{
 				return false;
 			}
-			else if ( mousePos.Y > this.Bottom && this.LastVisibleNode.IsInView )
+			else if ( mousePos.Y > this.ClientRectangle.Bottom && this.LastVisibleNode.IsInView )
 			{
 				return false;
 			}
-			else if ( mousePos.Y < this.Top && this.FirstVisibleNode.IsInView )
+			else if ( mousePos.Y < this.ClientRectangle.Top && this.FirstVisibleNode.IsInView )
 			{
 				return false;
 			}
 			
 			int iDiff = 0;
 
-			if ( mousePos.Y < this.Top )
+			if ( mousePos.Y < this.ClientRectangle.Top )
 			{
-				iDiff = base.Top - mousePos.Y;
+				iDiff = this.ClientRectangle.Top - mousePos.Y;
 			}
-			else if ( this.Bottom < mousePos.Y )
+			else if ( this.ClientRectangle.Bottom < mousePos.Y )
 			{
-				iDiff = mousePos.Y - this.Bottom;
+				iDiff = mousePos.Y - this.ClientRectangle.Bottom;
 			}
 			// The bigger the difference between bottom/top and the 
 			// mouse pointer the faster the control should scroll.
@@ -2568,11 +2568,11 @@ namespace Infragistics.Win.UltraWinTree
 
             // The direction comes from whether the pointer is above the control's top or below its
             // bottom; inside that range nothing happens.
-            if ( mousePos.Y < this.Top )
+            if ( mousePos.Y < this.ClientRectangle.Top )
             {
 			    iType = ScrollEventType.SmallDecrement;
             }
-            else if( mousePos.Y > this.Bottom )
+            else if( mousePos.Y > this.ClientRectangle.Bottom )
             {
                 iType = ScrollEventType.SmallIncrement;
             }
@@ -4146,14 +4146,14 @@ namespace Infragistics.Win.UltraWinTree
 			// whether or not they were marked handled.
 			base.OnKeyDown( e );
             
-			// Check for bits instead of values since modifier bits can be set
-			if ( ( (int) e.KeyData & (int) Keys.Escape ) == (int) Keys.Escape )
+			// Check the key code instead of the whole value since modifier bits can be set
+			if ( e.KeyCode == Keys.Escape )
 			{
-				// Escape is tested by masking bits, so it cancels even with modifiers held; Enter
+				// Escape is tested by key code, so it cancels even with modifiers held; Enter
 				// must match exactly with no modifiers, and Control with F2 commits.
 				this.ActiveNode.EndEdit( true );  
 			}
-			else if ( Keys.Enter == e.KeyData || ( ((int) e.KeyData & (int) ( Keys.Control | Keys.F2 )) == (int) ( Keys.Control | Keys.F2 ) ) )
+			else if ( Keys.Enter == e.KeyData || ( e.KeyCode == Keys.F2 && e.Control ) )
 			{
 				this.ActiveNode.EndEdit( false );
 			}
@@ -5375,9 +5375,12 @@ namespace Infragistics.Win.UltraWinTree
 			//
 			this.Update( );
 			// Update forces a synchronous paint so node bounds exist before the scroll position is
-			// recomputed from TopNode and the origin offset.
-			int scrollPos = this.TopNode.Bounds.Top + VScrollOriginOffSet;
-			this.ScrollbarControl.VScrollPosition = scrollPos;
+			// recomputed from TopNode's row index.
+			if ( this.TopNode != null )
+			{
+				int scrollPos = this.visibleNodes.IndexOf( this.TopNode );
+				this.ScrollbarControl.VScrollPosition = scrollPos;
+			}
 		}
 
 		/// <summary>
@@ -6434,7 +6437,7 @@ namespace Infragistics.Win.UltraWinTree
 			// needs arming.
 			UltraTreeNode node = this.GetNodeFromPoint( nodePoint );
 
-			// The timer is created or enabled only when the pointer reaches a different node, and
+			// The timer is created or restarted only when the pointer reaches a different node, and
 			// that node is remembered so the tick can check the pointer is still over it.
 			if ( node != this.autoDragExpandNode )
 			{
@@ -6448,6 +6451,7 @@ namespace Infragistics.Win.UltraWinTree
 					this.dragHoverTimer.Interval	= Math.Max( 1, this.autoDragExpandDelay );
 				}
 				this.autoDragExpandNode				= node;
+				this.dragHoverTimer.Enabled			= false;
 				this.dragHoverTimer.Enabled			= true;
 			}
 			
