@@ -243,7 +243,7 @@ namespace Infragistics.Win.UltraWinTree
 			if ( this.Expanded )
 				Utils.SerializeProperty( info, "Expanded", this.Expanded );
 
-			if ( !this.forceSupofExpInd )
+			if ( this.forceSupofExpInd )
 				Utils.SerializeProperty( info, "ForceSuppressionOfExpansionIndicator", this.forceSupofExpInd );
 
 			// The option-button state is written whenever it differs from Unchecked, independently
