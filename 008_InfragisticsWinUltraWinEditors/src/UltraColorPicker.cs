@@ -339,7 +339,7 @@ namespace Infragistics.Win.UltraWinEditors
 			// were getting focus only because we were the parent
 			// and we were looking for focusable children
 			//
-			if (null != editorElement && false == this.Editor.IsInEditMode)
+			if (null != editorElement && false == this.ColorPickerEditor.IsInEditMode)
 				this.ColorPickerEditor.EnterEditMode(editorElement);
 		}
 
@@ -359,9 +359,8 @@ namespace Infragistics.Win.UltraWinEditors
 		/// <param name="args"></param>
 		protected virtual void OnEditorKeyDown(object sender, KeyEventArgs args)
 		{
-			// The control's own KeyDown is raised first, so a subscriber can set Handled and
-			// suppress both Tab navigation and forwarding to the editor.
-			this.OnKeyDown(args);
+			// The control's own KeyDown has already been raised by OnColorListItemKeyDown, so a
+			// subscriber can set Handled and suppress both Tab navigation and forwarding to the editor.
 
 			// A handled key ends processing here. The editor's listener never sees it.
 			if ( args.Handled )
@@ -1145,7 +1144,7 @@ namespace Infragistics.Win.UltraWinEditors
 			// are dirtied so they regenerate.
 			if ( this.ColorPickerEditor.IsInEditMode )
 			{
-                this.Editor.ExitEditMode(true,true);
+                this.ColorPickerEditor.ExitEditMode(true,true);
 
 				this.ControlUIElement.DirtyChildElements();
 			}
