@@ -171,7 +171,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 
         /// <summary>
         /// Second editor, created by the Editor property with OwnerInfo and kept apart from
-        /// calcDropDownEditor. OnLeaveEditor calls ExitEditMode through this one.
+        /// calcDropDownEditor.
         /// </summary>
         private CalcDropDownEditor editor;
 
@@ -1713,11 +1713,11 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			public void OnLeaveEditor(EmbeddableEditorBase editor)
 			{
 				// Edit mode is checked on the CalcDropDownEditor instance, and the exit goes
-				// through the instance the Editor property returns, with both arguments true.
+				// through that same instance, with both arguments true.
 				// Afterwards the child elements are dirtied so the field is laid out again.
 				if (this.CalcDropDownEditor.IsInEditMode)
 				{
-					this.Editor.ExitEditMode(true, true);
+					this.CalcDropDownEditor.ExitEditMode(true, true);
 					this.ControlUIElement.DirtyChildElements();
 				}
 			}
@@ -1791,8 +1791,8 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
             if (this.Created)
             {
                 // These appearance changes may affect the height of the control
-                if ((AppearancePropIds)propChangeInfo.PropId == AppearancePropIds.ForeColor ||
-                    (AppearancePropIds)propChangeInfo.PropId == AppearancePropIds.AlphaLevel)
+                if ((AppearancePropIds)propChangeInfo.PropId == AppearancePropIds.FontData ||
+                    (AppearancePropIds)propChangeInfo.PropId == AppearancePropIds.Image)
                     UpdateControlBaseHeight();
 
                 // The id is always Appearance whatever the source, so changes to the field

@@ -415,9 +415,11 @@ namespace Infragistics.Win
 
 		private bool fontHooked;
 
+		// A change inside the font data is reported as a FontData change, with the font's own
+		// change as its trigger.
 		protected override void OnSubObjectPropChanged( PropChangeInfo propChange )
 		{
-			this.NotifyPropChange( propChange.PropId, propChange );
+			this.NotifyPropChange( AppearancePropIds.FontData, propChange );
 		}
 
 		public override bool ShouldSerialize()
