@@ -348,7 +348,7 @@ namespace Infragistics.Win
 
 			// Any other previous color picker element is reused only when it already sits under
 			// the same parent. Otherwise a new element is built.
-			if ( previousElement != null && previousButtonElement.Parent == parentElement && previousElement is EmbeddableColorPickerUIElement )
+			if ( previousButtonElement != null && previousButtonElement.Parent == parentElement && previousElement is EmbeddableColorPickerUIElement )
 			{                                      
 				previousElement.Initialize(owner, this, ownerContext, includeEditElements, reserveSpaceForEditElements, drawOuterBorders, isToolTip);
 				return ( previousElement as EmbeddableColorPickerUIElement );
@@ -641,9 +641,12 @@ namespace Infragistics.Win
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public void ResetColor()
 		{
-			// This goes through the Color setter, which calls Value only when the color differs,
-			// and Value throws outside edit mode.
-			this.Color = this.originalColor;
+			// In edit mode this goes through the Color setter, which calls Value only when the
+			// color differs. Outside edit mode, where Value throws, the field is set directly.
+			if ( this.IsInEditMode )
+				this.Color = this.originalColor;
+			else
+				this.color = this.originalColor;
             // The element is repainted only when one is being edited.
             if (this.ElementBeingEdited != null)
                 this.ElementBeingEdited.DirtyChildElements();
