@@ -1089,7 +1089,7 @@ namespace Infragistics.Win
 
 		/// <summary>
 		/// Returns false when the family has none of the regular, bold or italic styles, or when
-		/// the converted LOGFONT quality field equals 2; otherwise returns true.
+		/// the converted LOGFONT character set field equals 2; otherwise returns true.
 		/// </summary>
 		internal static bool IsNonSymbolFont( string fontName )
 		{
@@ -1134,7 +1134,7 @@ namespace Infragistics.Win
 				// ToLogFont fills lf from the font; if it throws, res stays true.
 				font.ToLogFont((object) lf);
  
-				if (lf.lfQuality == 2)
+				if (lf.lfCharSet == 2)
 					res			= false;
 			}
 			catch{}
