@@ -41,8 +41,8 @@ namespace Infragistics.Win
 		/// <summary>
 		/// Borderless form that hosts the edit control. When it is null, the edit control is
 		/// parented to the top-level control and positioned in that control's client coordinates.
-		/// Closing disposes it and sets it back to null, and PreFilterMessage and FormDeactivate
-		/// test it to skip work after the dropdown has closed.
+		/// Closing disposes it and sets it back to null, and FormDeactivate tests it to skip work
+		/// after the dropdown has closed.
 		/// </summary>
 		private Form						m_FormToBeDisplayed		= null;
 
@@ -933,7 +933,7 @@ namespace Infragistics.Win
 			if ( this.m_isMessagesDisabled )
 				return false;
 
-			if (m_FormToBeDisplayed == null)
+			if (!m_isDroppedDown)
 				return false;
 
 			switch (msg.Msg)

@@ -176,6 +176,13 @@ namespace Infragistics.Tests
 
 				Assert.False( calculator.IsDroppedDown );
 				Assert.Equal( "20", calculator.Text );
+
+				// A click on the form outside the drop-down closes it.
+				Send( box, WM_KEYDOWN, (int)Keys.F4 );
+				Assert.True( calculator.IsDroppedDown );
+				Message click = Message.Create( form.Handle, 0x201, IntPtr.Zero, IntPtr.Zero );
+				Application.FilterMessage( ref click );
+				Assert.False( calculator.IsDroppedDown );
 			}
 		}
 	}
