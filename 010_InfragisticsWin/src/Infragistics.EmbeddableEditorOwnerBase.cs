@@ -978,9 +978,9 @@ namespace Infragistics.Win
 		/// Retrieves an extended information object for the current editor context.
 		/// </summary>
 		/// <param name="ownerContext">The owner context that provides.</param>
-		public bool GetExtendedInfo( object ownerContext, ref object info ) 
+		public virtual bool GetExtendedInfo( object ownerContext, ref object info ) 
 		{
-			// This method is not virtual, so a subclass cannot answer it directly. It only
+			// A subclass may override this method to answer directly. By default it only
 			// forwards to another owner, or else clears info and returns false.
 			EmbeddableEditorOwnerBase owner = this.GetRealOwner( ownerContext );
 			if ( null != owner )
