@@ -133,7 +133,12 @@ namespace Infragistics.Win
 			{
 				// White pixels of the bitmap show through, because White is the transparency key
 				// set in the constructor.
-				this.BackgroundImage = new System.Drawing.Bitmap(resourceStream);
+				System.Drawing.Image oldImage = this.BackgroundImage;
+				using ( resourceStream )
+				using ( System.Drawing.Bitmap loaded = new System.Drawing.Bitmap(resourceStream) )
+					this.BackgroundImage = new System.Drawing.Bitmap(loaded);
+				if ( oldImage != null )
+					oldImage.Dispose();
 				return;
 			}
 			
