@@ -532,8 +532,9 @@ namespace Infragistics.Win.UltraWinMaskedEdit
                 this.sections.Initialize(this.MaskEditor, this);
 
                 // On a miss the freshly initialized collection itself is cached, and this object
-                // keeps using that same instance.
+                // works on its own clone of it.
                 this.MaskEditor.ParsedMaskCache[newMask] = this.sections;
+                this.sections = this.sections.CloneSection(this);
                 // Past 200 entries, every key after the first 200 in enumeration order is removed;
                 // any exception during that pass is swallowed.
                 if (this.MaskEditor.ParsedMaskCache.Count > 200)
