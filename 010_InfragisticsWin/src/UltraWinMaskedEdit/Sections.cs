@@ -1541,10 +1541,10 @@ namespace Infragistics.Win.UltraWinMaskedEdit
         internal override void SetContent(String str)
         {
             // j walks the input string while i walks the display characters, so input characters
-            // fill editable positions in order and literal positions consume none. Example:
-            // editable, literal, editable with "ab" puts a and b on either side of the literal. A
-            // shorter string empties the remaining editable positions, and extra characters are
-            // ignored.
+            // fill editable positions in order and each literal position consumes one input
+            // character without changing. Example: editable, literal, editable with "a-b" puts a
+            // and b on either side of the literal. A shorter string empties the remaining editable
+            // positions, and extra characters are ignored.
             int j = 0;
             
 			for (int i = 0; i < this.DisplayChars.Count; i++)
@@ -1560,6 +1560,8 @@ namespace Infragistics.Win.UltraWinMaskedEdit
 
                     dc.Char = chr;
                 }
+                else if (j < str.Length)
+                    j++;
             }
         }
 
