@@ -254,6 +254,9 @@ namespace Infragistics.Win.UltraWinProgressBar
 				this.style			= pSource.style;
 				this.label			= pSource.label;
 				this.showLabel		= pSource.showLabel;
+				this.segmentWidth	= pSource.segmentWidth;
+				this.fillAppearance	= pSource.fillAppearance;
+				this.percentSettings	= pSource.percentSettings;
 			}
 		}
 			#endregion InitializeFrom 
