@@ -1353,7 +1353,7 @@ namespace Infragistics.Win.UltraWinTabs
 				if ( this.imageSize == value )
 					return;
 
-                if ( value.Width < 0 || value.Width < 0 )
+                if ( value.Width < 0 || value.Height < 0 )
                     throw new NotSupportedException( StringResources.GetString("LE_NotSupportedException_162") );
                 
 				this.imageSize = value;
@@ -1531,7 +1531,7 @@ namespace Infragistics.Win.UltraWinTabs
 				if ( this.padding == value )
 					return;
 
-                if ( value.Width < 0 || value.Width < 0 ) 
+                if ( value.Width < 0 || value.Height < 0 ) 
                     throw new NotSupportedException( StringResources.GetString("LE_NotSupportedException_163") ); 
 				
 				this.padding = value;
@@ -1812,6 +1812,9 @@ namespace Infragistics.Win.UltraWinTabs
 			this.ScrollArrowStyle	= ScrollArrowStyle.VisualStudio;
 
 			this.TabsPerRow		= DEFAULT_TABSPERROW;
+			this.TabHeight		= TabHeightDefault;
+			this.ScaleImages	= DEFAULT_SCALEIMAGES;
+			this.MaxTabWidth	= DefaultMaxTabWidth;
 		}
 		#endregion //Reset
 
@@ -1854,7 +1857,8 @@ namespace Infragistics.Win.UltraWinTabs
 				(null != this.imageList)								||
 				(ScrollArrowStyle.VisualStudio != this.scrollArrowStyle)||
 				ShouldSerializedPadding()								||
-				(this.tabsPerRow != DEFAULT_TABSPERROW);
+				(this.tabsPerRow != DEFAULT_TABSPERROW)					||
+				(this.maxTabWidth != DefaultMaxTabWidth);
 
                 
 		}
