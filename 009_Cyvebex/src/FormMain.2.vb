@@ -386,8 +386,12 @@ Partial Public Class FormMain
                 RecipeFormSearchShow()
             Case Is = "Search Next"
                 ' Passes the visible index just after the active row, so the search continues past
-                ' the current match. An active row is required.
-                SearchRecipe(Me.gridRecipe.ActiveRow.VisibleIndex + 1)
+                ' the current match. With no active row it starts from the top.
+                If Me.gridRecipe.ActiveRow Is Nothing Then
+                    SearchRecipe(0)
+                Else
+                    SearchRecipe(Me.gridRecipe.ActiveRow.VisibleIndex + 1)
+                End If
             Case Is = "Units"
                 RecipeFormUnitShow()
             Case Is = "Help"
