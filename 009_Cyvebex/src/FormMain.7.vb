@@ -25,21 +25,11 @@ Partial Public Class FormMain
         ' No matching rows gives an upper bound of -1, and the function then returns an empty
         ' string.
         If Not tIngredRows.GetUpperBound(0) = -1 Then
+            ' The rows are sorted by Ingred_Num, so the output order follows Ingred_Num and not the
+            ' view's sort, even when the numbers have gaps.
+            System.Array.Sort(tIngredRows, New FormNutrDetails.IngredNumComparer)
             For tItemCount = 0 To tIngredRows.GetUpperBound(0)
-                Dim tInx As Integer
-                ' Scans the whole match for the row whose Ingred_Num is position tItemCount+1, so
-                ' the output order follows Ingred_Num and not the view's sort.
-                For tInx = 0 To tIngredRows.GetUpperBound(0)
-                    If tIngredRows(tInx)("Ingred_Num") = tItemCount + 1 Then
-                        Exit For
-                    End If
-                Next
-                ' When no row has that number, the loop leaves tInx one past the end. It is
-                ' clamped to the last found row, so with rows numbered 1, 2 and 5 the third line
-                ' repeats the last row in the array.
-                If tInx > tIngredRows.GetUpperBound(0) Then
-                    tInx = tIngredRows.GetUpperBound(0)
-                End If
+                Dim tInx As Integer = tItemCount
                 If mServings = 0 Then
                     tQuant = ""
                 ElseIf mServings = mScaled Then

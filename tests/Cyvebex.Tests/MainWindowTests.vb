@@ -156,6 +156,12 @@ Public Class MainWindowTests
         Assert.Equal({"335.17", "26.78g", "41%", "591.58mg", "197%", "**"}, {main.lblNFCaloriesVal.Text, main.lblNFTotalFatVal.Text,
             main.lblNFTotalFatDVal.Text, main.lblNFCholesterolVal.Text, main.lblNFCholesterolDVal.Text, main.lblNFSugarsDVal.Text})
         Assert.StartsWith("Beat the eggs with the milk", main.UTEPreparation.Text)
+
+        ' Ingredient numbers with a gap (the eggs renumbered from 1 to 9): each ingredient once, in number order.
+        main.dvIngredient.Table.Select("Recipe_Cod = " & main.gridRecipe.ActiveRow.Cells("Recipe_Cod").Text & " AND Ingred_Num = 1")(0)("Ingred_Num") = 9
+        ClickRow(0)
+        ClickRow(1)
+        Assert.Equal({"1 fl oz milk", "1 tbsp butter", "1 dash salt", "1 dash black pepper", "3 large eggs"}, Lines(main.UTEIngredients.Text))
     End Sub
 
     <Fact>
