@@ -991,7 +991,7 @@ Partial Public Class dsRecipe
 
     End Class
 
-    ' The two handler delegates in dsRecipe.2.Designer.vb name these; no table raises them.
+    ' The two handler delegates in dsRecipe.RecipeRowNullsAndEvents.Designer.vb name these; no table raises them.
     Public Class IngredientRowChangeEvent
         Inherits EventArgs
     End Class
