@@ -84,11 +84,12 @@ Partial Public Class FormMain
                     Case "FoundCategories"
                         'When ever a Yield line is found capture the integer value
                         If InStr(line, "Yield: ") <> 0 Then
+                            ' Only the first number counts: "6 to 8 Servings" gives 6.
                             Temp4 = ""
                             For Temp1 = 1 To Len(line)
                                 Temp2 = Mid(line, Temp1, 1)
                                 Temp3 = InStr("1234567890", Temp2)
-                                If Temp3 <> 0 Then Temp4 += Temp2
+                                If Temp3 <> 0 Then Temp4 += Temp2 Else If Temp4 <> "" Then Exit For
                             Next
                             If Val(Temp4) <> 0 And Val(Temp4) <= 999 Then
                                 stage = "FoundServings"

@@ -4,6 +4,7 @@ using System.Collections.Specialized;
 using System.Text;
 using System.IO;
 using System.Net;
+using System.Net.Security;
 using System.Net.Sockets;
 using System.Threading;
 
@@ -87,6 +88,7 @@ namespace RaltaNex.Net
 		private string		HTMLData;
 		private bool		Complex;
 		private string		Md5String;
+		private SslStream	tls;
 		private string		ServerResponse;
 		private string		ToAddressStr;
 		private string		BccAddressStr;
@@ -271,7 +273,13 @@ namespace RaltaNex.Net
 			try
 			{
 				mybyte = Encoding.Default.GetBytes(Message);
-				nmsgsnd = socket.Send(mybyte, mybyte.Length, SocketFlags.None);
+				if(tls != null)
+				{
+					tls.Write(mybyte, 0, mybyte.Length);
+					nmsgsnd = mybyte.Length;
+				}
+				else
+					nmsgsnd = socket.Send(mybyte, mybyte.Length, SocketFlags.None);
 				return(nmsgsnd);	
 			}
 			catch
@@ -295,7 +303,13 @@ namespace RaltaNex.Net
 						sndinc = totread;
 					totread -= sndinc;
 					mybyte		= Encoding.Default.GetBytes(Message.Substring(sp, sndinc));
-					tmpsndlen += socket.Send(mybyte, mybyte.Length, 0);
+					if(tls != null)
+					{
+						tls.Write(mybyte, 0, mybyte.Length);
+						tmpsndlen += mybyte.Length;
+					}
+					else
+						tmpsndlen += socket.Send(mybyte, mybyte.Length, 0);
 					sp += sndinc;
 				}while(sp < Size);
 			}
@@ -313,7 +327,7 @@ namespace RaltaNex.Net
 			try
 			{
 				bnoutput.Initialize();
-				noutput = socket.Receive(bnoutput, (1024),0);
+				noutput = tls != null ? tls.Read(bnoutput, 0, 1024) : socket.Receive(bnoutput, (1024),0);
 				strtmp = Encoding.Default.GetString(bnoutput,0,noutput);
 				return(strtmp);
 			}
@@ -326,6 +340,11 @@ namespace RaltaNex.Net
 		{
 			try
 			{
+				if(tls != null)
+				{
+					tls.Close();
+					tls = null;
+				}
 				socket.Close();
 				isconnected = false;
 			}
@@ -368,6 +387,14 @@ namespace RaltaNex.Net
 				if(ServerResponse.Trim().Length == 0)
 				{
 					return(SMTP_ERROR_NETWORK_ERROR);
+				}
+				// A reply may take several reads: it is whole once it ends with a line break and
+				// its last line is not a continuation line such as "250-SIZE".
+				string more = ServerResponse;
+				while(more.Length > 0 && (!ServerResponse.EndsWith("\n") || ServerResponse[ServerResponse.TrimEnd('\r', '\n').LastIndexOf('\n') + 4] == '-'))
+				{
+					more = SocketReceive();
+					ServerResponse += more;
 				}
 				Md5String = ServerResponse;
 			}
@@ -493,7 +520,6 @@ namespace RaltaNex.Net
 						strWork += "</BODY>\r\n</HTML>";
 					}
 					FindImages(strWork);
-					MessageFileBody = MessageFileBody.Replace("=", "=3D");
 					Data = MessageFileBody;
 				}
 				else
@@ -512,10 +538,6 @@ namespace RaltaNex.Net
 				if(retval != SMTP_ERROR_SUCCESS)
 				{
 					return(retval);
-				}
-				if(Convert.ToInt32(MessageTypeValue) == ((int)SmtpMessageType.Html))
-				{
-					MessageFileBody = MessageFileBody.Replace("=", "=3D");
 				}
 				Data = MessageFileBody;
 			}
@@ -769,12 +791,14 @@ namespace RaltaNex.Net
 				if(Receive() != WEBMAIL_HELO_MAIL_OR_RCPT_COMMAND_SUCCESS)
 				{
 					FailedAddresses.Add(ToAddress);
+					SocketClose();
+					ConnectToMailServer();
 					return(SMTP_ERROR_RCPT_COMMAND_FAILED);
 				}
 				i = i + 1;
 			}
 			tmpflg = MIMEData();
-			if(tmpflg == 1)
+			if(tmpflg != SMTP_ERROR_SUCCESS)
 			{
 				SocketClose();
 				ConnectToMailServer();
@@ -986,7 +1010,9 @@ namespace RaltaNex.Net
 					}
 				}
 			}
-			MessageFileBody = FileData;
+			// The HTML goes out quoted-printable, so its "=" is escaped before the embedded images,
+			// which are base64, are added.
+			MessageFileBody = FileData.Replace("=", "=3D");
 			MessageFileBody += "\r\n" + "\r\n";
 			if(AttachmentList.Count > 0)
 			{
@@ -1444,9 +1470,9 @@ namespace RaltaNex.Net
 				}
 				else
 					tmpflg = PrepareBody(Convert.ToString(AttachmentList[k]), ref mimedata);
-				if(tmpflg == 1)
+				if(tmpflg != SMTP_ERROR_SUCCESS)
 				{
-					return(1);
+					return(tmpflg);
 				}
 				mytmpbody = mytmpbody.Append(mimedata);
 			}
@@ -1589,7 +1615,7 @@ namespace RaltaNex.Net
 		private int Mail(string MailFrom)
 		{
 			char[] bsent=new char[280];	
-			string sent="MAIL FROM: "+ StripLineBreaks(MailFrom) + "\r\n";
+			string sent="MAIL FROM:<"+ StripLineBreaks(MailFrom) + ">\r\n";
 			bsent=sent.ToCharArray();
 			string send=new string(bsent);
 			try
@@ -1608,7 +1634,7 @@ namespace RaltaNex.Net
 		private int Rcpt(string MailTo)
 		{
 			char[] bsent=new char[256];	
-			string sent="RCPT TO: "+ StripLineBreaks(MailTo) + "\r\n";
+			string sent="RCPT TO:<"+ StripLineBreaks(MailTo) + ">\r\n";
 			bsent=sent.ToCharArray();
 			string send=new string(bsent);
 			try
@@ -1670,6 +1696,30 @@ namespace RaltaNex.Net
 					return(SMTP_ERROR_NETWORK_ERROR);
 				}
 				if(Receive() != WEBMAIL_HELO_MAIL_OR_RCPT_COMMAND_SUCCESS)
+				{
+					SocketClose();
+					return(SMTP_ERROR_HELO_COMMAND_FAILED);
+				}
+				// The user name and password go only over TLS: the server must offer STARTTLS,
+				// and after the handshake the session starts again with EHLO.
+				sent = "STARTTLS\r\n";
+				if(ServerResponse.ToUpper().IndexOf("STARTTLS") == -1 || SocketSend(sent, sent.Length, tout) == -1 || Receive() != WEBMAIL_CONNECTION_OK)
+				{
+					SocketClose();
+					return(SMTP_ERROR_AUTH_COMMAND_FAILED);
+				}
+				try
+				{
+					tls = new SslStream(new NetworkStream(socket));
+					tls.AuthenticateAsClient(servadd);
+				}
+				catch
+				{
+					SocketClose();
+					return(SMTP_ERROR_CONNECTION_FAILED);
+				}
+				sent=("EHLO "+ servadd + "\r\n");
+				if(SocketSend(sent, sent.Length, tout) == -1 || Receive() != WEBMAIL_HELO_MAIL_OR_RCPT_COMMAND_SUCCESS)
 				{
 					SocketClose();
 					return(SMTP_ERROR_HELO_COMMAND_FAILED);

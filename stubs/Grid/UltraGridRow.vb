@@ -236,7 +236,7 @@ Public Class UltraGridRow
             For Each cell As UltraGridCell In Me._cells.All
                 ' A cell still in edit mode keeps the value it had before the edit.
                 If Not cell.IsInEditMode Then cell.ClearOriginalValue()
-                cell.RejectUnboundData()
+                cell.CommitUnboundData()
                 cell.SetDataChanged(False)
             Next
         End If
@@ -250,6 +250,11 @@ Public Class UltraGridRow
             Dim editable As IEditableObject = TryCast(Me._listObject, IEditableObject)
             If editable IsNot Nothing Then editable.CancelEdit()
             Me._editing = False
+        End If
+        If Me._cells IsNot Nothing Then
+            For Each cell As UltraGridCell In Me._cells.All
+                cell.RejectUnboundData()
+            Next
         End If
         Me._dataChanged = False
         Me.InvalidateItem(True)

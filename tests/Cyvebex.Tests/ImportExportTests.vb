@@ -36,7 +36,7 @@ Public Class ImportExportTests
         " " & vbCrLf &
         "      Title: Lemonade" & vbCrLf &
         " Categories: Drinks" & vbCrLf &
-        "      Yield: 6 Servings" & vbCrLf &
+        "      Yield: 6 to 8 Servings" & vbCrLf &
         " " & vbCrLf &
         "      4 lg Lemons" & vbCrLf &
         "    1.5 qt Water" & vbCrLf &

@@ -122,6 +122,17 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub UpdateKeepsAnUnboundValueAndCancelUpdatePutsItBack()
+        grid.DisplayLayout.Bands(0).Columns.Add("Note")
+        Dim cell As UltraGridCell = grid.Rows(1).Cells("Note")
+        cell.Value = "fresh"
+        grid.Rows(1).Update()
+        cell.Value = "stale"
+        grid.Rows(1).CancelUpdate()
+        Assert.Equal("fresh", cell.Value)
+    End Sub
+
+    <Fact>
     Public Sub ClickOnAButtonCellRaisesClickCellButton()
         Dim column As UltraGridColumn = grid.DisplayLayout.Bands(0).Columns.Add("Go")
         column.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button
@@ -160,5 +171,10 @@ Public Class GridTests
         combo.ActiveRow = combo.Rows(3)
         Assert.Equal(4, combo.Value)
         Assert.Equal("Ash", combo.Text)
+        ' A drop-down list has no edit window to take a text that a TextChanged handler changed.
+        combo.DropDownStyle = UltraComboStyle.DropDownList
+        AddHandler combo.TextChanged, Sub(s, e) If combo.Text = "Birch" Then combo.Text = "Maple"
+        combo.ActiveRow = combo.Rows(1)
+        Assert.Equal("Maple", combo.Text)
     End Sub
 End Class

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Linq;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Infragistics.Win.UltraWinTree;
@@ -149,6 +150,30 @@ namespace Infragistics.Tests
 
 			Assert.Same( soups, collapsed );
 			Assert.False( soups.Expanded );
+		}
+
+		[Fact]
+		public void RootLinesStayBesideTheirRootsWhenScrolledSideways()
+		{
+			this.tree.ShowLines = true;
+			this.tree.ShowRootLines = true;
+			this.tree.Nodes.Add( "Wide", new string( 'W', 120 ) );
+			this.tree.Refresh();
+			this.tree.Refresh();   // the bar is decided from the layout in place
+			this.tree.ScrollbarControl.HScrollPosition = 40;
+			this.tree.Refresh();
+
+			var lines = new List<Rectangle>();
+			var elements = new List<Infragistics.Win.UIElement> { this.tree.UIElement };
+			for ( int i = 0; i < elements.Count; i++ )
+			{
+				elements.AddRange( elements[i].ChildElements.Cast<Infragistics.Win.UIElement>() );
+				if ( elements[i] is NodeConnectorUIElement )
+					lines.Add( elements[i].Rect );
+			}
+			Rectangle root = this.tree.Nodes[0].Bounds;
+			Assert.Equal( 40, this.tree.UIElement.RectInsideBorders.Left - root.Left );
+			Assert.Contains( lines, r => r.Left == root.Left && r.Top < root.Bottom );
 		}
 
 		[Fact]

@@ -610,12 +610,10 @@ Public Class BandsCollection
 	Friend Sub CopyBandHierarchy( bands As BandsCollection, parentBandSource As UltraGridBand, parentBandDest As UltraGridBand, categories As PropertyCategories )
 		Dim column As UltraGridColumn = Nothing, index As Integer
 		' Root bands, and bands whose source has no parent column, get no parent column.
-		' Otherwise the destination parent's column at one less than the source parent
-		' column's index is used; an index of 0 leaves it Nothing.
+		' Otherwise the destination parent's column at the source parent column's index is used.
 		If parentBandDest IsNot Nothing AndAlso parentBandSource.ParentColumn IsNot Nothing Then
-			' look for the parent column by the index of the previous column
+			' look for the parent column by the index of the source's parent column
 			index = parentBandSource.ParentColumn.Index
-			index -= 1
 
 			If index >= 0 Then
 				column = parentBandDest.Columns( index )

@@ -589,10 +589,9 @@ Public Class UltraCombo
 			newString = Me.Text
 		End Try
 
-		' The edit window is re-synced unless Text came back unchanged and the edit window is
-		' missing or in auto edit. That keeps auto-edit typing from being overwritten by its
-		' own text.
-		If Not oldString.Equals(newString) OrElse (Not Nothing Is Me.Textbox AndAlso Not Me.Textbox.InAutoEdit) Then
+		' An existing edit window is re-synced unless Text came back unchanged and it is in auto
+		' edit. That keeps auto-edit typing from being overwritten by its own text.
+		If Not Nothing Is Me.Textbox AndAlso (Not oldString.Equals(newString) OrElse Not Me.Textbox.InAutoEdit) Then
 			Me.Textbox.SetText(Me.Text)
 		End If
 

@@ -2250,8 +2250,8 @@ Public NotInheritable Class UltraGridCell
     Friend ReadOnly Property IsCursorOverEditButton() As Boolean
         Get
             ' Uses the current mouse position, so the answer depends on where the pointer is
-            ' when this is read, not on a stored click.
-            Dim pt As Point = Cursor.Position
+            ' when this is read, not on a stored click. The elements are in grid coordinates.
+            Dim pt As Point = CType(Me.Layout.Grid, Control).PointToClient(Cursor.Position)
             Return Me.IsPointOverEditButton(pt)
         End Get
     End Property
@@ -2489,21 +2489,22 @@ Public NotInheritable Class UltraGridCell
     End Property
 
     ''' <summary>
-    ''' Uses the private field, so it never creates a tracker, and it acts only for bound
-    ''' columns.
+    ''' Uses the private field, so it never creates a tracker, and it acts only for unbound
+    ''' columns: the current value becomes the original.
     ''' </summary>
     Friend Sub CommitUnboundData()
-        If Me._column.IsBound AndAlso Me._unboundData IsNot Nothing Then
-            Me._unboundData.RestoreOriginal()
+        If Not Me._column.IsBound AndAlso Me._unboundData IsNot Nothing Then
+            Me._unboundData.SaveCurrentAsOriginal()
         End If
     End Sub
 
     ''' <summary>
-    ''' Does nothing when no tracker exists, so it never creates one.
+    ''' Does nothing when no tracker exists, so it never creates one. The original value is put
+    ''' back.
     ''' </summary>
     Friend Sub RejectUnboundData()
         If Me._unboundData IsNot Nothing Then
-            Me._unboundData.SaveCurrentAsOriginal()
+            Me._unboundData.RestoreOriginal()
         End If
     End Sub
 

@@ -200,10 +200,9 @@ namespace Infragistics.Win.UltraWinTree
                         nodeRect = parentNode.Bounds;
                         nodeRect.Width = tree.Indent;
                         nodeRect.Y = topLine;
-                        // The height is the gap between the two ends. Adding left minus the area's
-                        // left edge shifts the segment by minus the horizontal scroll position.
+                        // The height is the gap between the two ends. The node's bounds already
+                        // hold the horizontal scroll position.
                         nodeRect.Height = bottomLine - topLine;
-                        nodeRect.Offset(left - this.RectInsideBorders.Left, 0);
 
                         NodeConnectorUIElement e = (NodeConnectorUIElement)UIElement.ExtractExistingElement(oldElements, typeof(NodeConnectorUIElement), true);
 

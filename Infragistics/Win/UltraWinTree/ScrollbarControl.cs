@@ -89,12 +89,12 @@ namespace Infragistics.Win.UltraWinTree
 			
 			if( value == true )
 			{
-				// The setter only takes effect once the vertical bar object exists.
-				// UpdateVerticalScrollBar then sets the range through VerticalScroll, which
+				// The setter only takes effect once the vertical bar object exists, so
+				// UpdateVerticalScrollBar first sets the range through VerticalScroll, which
 				// creates the object if needed.
+				this.UpdateVerticalScrollBar();
 				if ( ! this.VScrollVisible )
 					this.VScrollVisible = true;
-				this.UpdateVerticalScrollBar();
 			}
 			else
 			{

@@ -531,8 +531,8 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 		}
 
         /// <summary>
-        /// OK, F4 and, with auto close-up, Enter or equals set this true. DoCloseUp also sets it
-        /// true. DoDropDown and the Cancel handler reset it to false.
+        /// OK, F4 and, with auto close-up, Enter or equals set this true. DoDropDown and the
+        /// Cancel handler reset it to false, so a close by Escape or Cancel leaves it false.
         /// </summary>
         internal bool ClosedThruOkPress
         {
@@ -817,8 +817,6 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			EmbeddableCalcDropDownUIElement elem = ElementBeingEdited as EmbeddableCalcDropDownUIElement;
 			if (elem != null)
 			{
-				// Every close-up that reaches this point sets the flag true.
-				this.ClosedThruOkPress = true;
 				// Restores the position saved by DoDropDown, then shows and focuses the text box
 				// so typing resumes there.
 				this.TextBox.Location = this.textBoxLocationBeforeDropDown;
